@@ -36,6 +36,11 @@ Public Class MainForm
         grid.ColHeaderTreeView = headertree
         Controls.Add(grid)
         Controls.Add(buttons)
+        AddButton("绘制文档", AddressOf DrawDocument)
+    End Sub
+
+    Private Sub DrawDocument(ByVal sender As Object, ByVal e As EventArgs)
+        Call New DrawDocumentForm().Show()
     End Sub
 
     Private Sub AddButton(ByVal caption As String, ByVal job As EventHandler)
