@@ -215,12 +215,13 @@ Public Class WebParmHtml
                             ' also covers this level. The slot then gets the placeholder text,
                             ' keeps the remaining colspan, takes the rowspan minus one and reuses
                             ' the same tree node. The column counter then jumps past the covered
-                            ' columns before this cell is placed. mycolumcount only holds that
+                            ' columns, and past each next column covered so, before this cell is
+                            ' placed. mycolumcount only holds that
                             ' rowspan here. Example: a rowspan 2 cell at column 0 of level 0 puts
                             ' a placeholder with rowspan 1 in column 0 of level 1, and the first
                             ' cell of level 1 lands in column 1.
                             mycolumcount = myvalues(i - 1, columncount, 2)
-                            If mycolumcount > 1 Then
+                            Do While mycolumcount > 1
 
                                 myvalues(i, columncount, 0) = "NOOK游平NO"
                                 myvalues(i, columncount, 1) = myvalues(i - 1, columncount, 1)
@@ -228,7 +229,8 @@ Public Class WebParmHtml
                                 ttsource(i, columncount) = ttsource(i - 1, columncount)
 
                                 columncount = columncount + myvalues(i - 1, columncount, 1)
-                            End If
+                                mycolumcount = myvalues(i - 1, columncount, 2)
+                            Loop
                         End If
                         myvalue = Trim(mycell.InnerText & "")
                         myvalues(i, columncount, 0) = myvalue
