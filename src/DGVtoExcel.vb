@@ -1,5 +1,5 @@
 Imports Microsoft.Office.Interop
-Module DGVtoExcel
+Public Module DGVtoExcel
     ''' <summary>
     ''' True表示成功，失败表示失败，如果失败，再调用JtExcel方法
     ''' </summary>

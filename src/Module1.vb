@@ -1,0 +1,164 @@
+''' <summary>
+''' 公用函数：颜色、字体、图片与字符串的互换，方案文件(INI)的读写，表格的复制，打印机、汇总列与纸张的判断。
+''' 转换成的字符串可直接放进VBScript的字符串中：字体为“名称,字号(磅),样式”，颜色为ARGB整数(Color.Empty为空串)，图片为Base64。
+''' </summary>
+Public Module Module1
+    Public Function ConvertColorToString(ByVal mycolor As Color) As String
+        If mycolor.IsEmpty Then Return ""
+        Return CStr(mycolor.ToArgb())
+    End Function
+
+    ''' <summary>空串或无法识别的字符串返回Color.Empty</summary>
+    Public Function ConvertStringToColor(ByVal colorstring As String) As Color
+        Dim argb As Integer
+        If Integer.TryParse(colorstring, argb) Then Return Color.FromArgb(argb)
+        Return Color.Empty
+    End Function
+
+    Public Function ConvertFontToString(ByVal myfont As Font) As String
+        If myfont Is Nothing Then Return ""
+        Return myfont.Name & "," & myfont.SizeInPoints.ToString(Globalization.CultureInfo.InvariantCulture) & "," & CInt(myfont.Style)
+    End Function
+
+    ''' <summary>空串或无法识别的字符串返回Nothing</summary>
+    Public Function ConvertStringToFont(ByVal fontstring As String) As Font
+        Dim parts() As String = Split(fontstring & "", ",")
+        Dim fontsize As Single, fontstyle As Integer
+        If parts.Length < 3 OrElse Not Single.TryParse(parts(parts.Length - 2), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, fontsize) _
+            OrElse Not Integer.TryParse(parts(parts.Length - 1), fontstyle) Then Return Nothing
+        Return SetFont(Join(parts.Take(parts.Length - 2).ToArray(), ","), fontsize, fontstyle)
+    End Function
+
+    Public Function ConvertImageToString(ByVal imagefile As String) As String
+        Return Convert.ToBase64String(IO.File.ReadAllBytes(imagefile))
+    End Function
+
+    ''' <summary>无法识别的字符串返回Nothing</summary>
+    Public Function ConvertStringToImage(ByVal imagestring As String) As Image
+        Try
+            Return Image.FromStream(New IO.MemoryStream(Convert.FromBase64String(imagestring)))
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
+
+#Region "方案文件(INI)"
+    ''' <summary>
+    ''' 写入INI文件(UTF-8)：[section]节中的 key=value，没有该节或该键时添加。值中的 \、回车、换行写成 \\、\r、\n，GetINI读回原文。
+    ''' </summary>
+    Public Sub WriteINI(ByVal section As String, ByVal key As String, ByVal value As String, ByVal inifile As String)
+        Dim lines As New List(Of String)
+        If IO.File.Exists(inifile) Then lines.AddRange(IO.File.ReadAllLines(inifile))
+        Dim line As String = key & "=" & (value & "").Replace("\", "\\").Replace(vbCr, "\r").Replace(vbLf, "\n")
+        Dim insertat As Integer
+        Dim i As Integer = FindINIKey(lines, section, key, insertat)
+        If i >= 0 Then
+            lines(i) = line
+        ElseIf insertat >= 0 Then
+            lines.Insert(insertat, line)
+        Else
+            lines.Add("[" & section & "]")
+            lines.Add(line)
+        End If
+        IO.File.WriteAllLines(inifile, lines)
+    End Sub
+
+    ''' <summary>读INI文件，文件、节或键不存在时返回defaultvalue</summary>
+    Public Function GetINI(ByVal section As String, ByVal key As String, ByVal defaultvalue As String, ByVal inifile As String) As String
+        If Not IO.File.Exists(inifile) Then Return defaultvalue
+        Dim lines As New List(Of String)(IO.File.ReadAllLines(inifile))
+        Dim insertat As Integer
+        Dim i As Integer = FindINIKey(lines, section, key, insertat)
+        If i < 0 Then Return defaultvalue
+        Return Text.RegularExpressions.Regex.Replace(lines(i).Substring(lines(i).IndexOf("=") + 1), "\\[\\rn]", Function(m) If(m.Value = "\r", vbCr, If(m.Value = "\n", vbLf, "\")))
+    End Function
+
+    ''' <summary>
+    ''' 返回节section中键key所在的行号，没有时为-1；insertat为该节最后一个非空行之后的行号，没有该节时为-1。节名和键名不区分大小写。
+    ''' </summary>
+    Private Function FindINIKey(ByVal lines As List(Of String), ByVal section As String, ByVal key As String, ByRef insertat As Integer) As Integer
+        Dim insection As Boolean = False
+        insertat = -1
+        For i As Integer = 0 To lines.Count - 1
+            Dim t As String = lines(i).Trim()
+            If t.StartsWith("[") AndAlso t.EndsWith("]") Then
+                insection = String.Compare(t.Substring(1, t.Length - 2).Trim(), section, True) = 0
+                If insection Then insertat = i + 1
+            ElseIf insection AndAlso t <> "" Then
+                Dim p As Integer = lines(i).IndexOf("=")
+                If p >= 0 AndAlso String.Compare(lines(i).Substring(0, p).Trim(), key, True) = 0 Then Return i
+                insertat = i + 1
+            End If
+        Next
+        Return -1
+    End Function
+#End Region
+
+    ''' <summary>
+    ''' 把source的列(类型、名称、标题、宽度、可见、显示顺序、样式)、行(值、样式)以及表格的默认、标题、交替行样式和网格线颜色
+    ''' 复制到target，使副本的打印和导出与原表相同
+    ''' </summary>
+    Public Sub CopyDataGridView(ByVal source As DataGridView, ByVal target As DataGridView)
+        target.Columns.Clear()
+        target.AllowUserToAddRows = source.AllowUserToAddRows
+        For Each col As DataGridViewColumn In source.Columns
+            'Mono的Clone是浅复制，新列与原列会共用标题单元格，所以新建同类的列再复制各属性
+            Dim newcol As DataGridViewColumn = CType(Activator.CreateInstance(col.GetType()), DataGridViewColumn)
+            newcol.Name = col.Name
+            newcol.HeaderText = col.HeaderText
+            newcol.Width = col.Width
+            newcol.Visible = col.Visible
+            newcol.ValueType = col.ValueType
+            newcol.SortMode = col.SortMode
+            newcol.DefaultCellStyle = New DataGridViewCellStyle(col.DefaultCellStyle)
+            If col.HeaderCell.HasStyle Then newcol.HeaderCell.Style = New DataGridViewCellStyle(col.HeaderCell.Style)
+            target.Columns.Add(newcol)
+        Next
+        '按显示顺序逐列移到最后。Mono只把DisplayIndex=列数排在所有列之后(范围内的值不挪动其他列)，.NET不接受此值，用列数-1
+        For Each col As DataGridViewColumn In source.Columns.Cast(Of DataGridViewColumn).OrderBy(Function(c) c.DisplayIndex)
+            Try
+                target.Columns(col.Index).DisplayIndex = target.ColumnCount
+            Catch ex As ArgumentOutOfRangeException
+                target.Columns(col.Index).DisplayIndex = target.ColumnCount - 1
+            End Try
+        Next
+        For Each row As DataGridViewRow In source.Rows
+            If row.IsNewRow Then Continue For
+            Dim newrow As DataGridViewRow = target.Rows(target.Rows.Add())
+            newrow.Height = row.Height
+            newrow.Visible = row.Visible
+            If row.HasDefaultCellStyle Then newrow.DefaultCellStyle = New DataGridViewCellStyle(row.DefaultCellStyle)
+            For Each cell As DataGridViewCell In row.Cells
+                newrow.Cells(cell.ColumnIndex).Value = cell.Value
+                If cell.HasStyle Then newrow.Cells(cell.ColumnIndex).Style = New DataGridViewCellStyle(cell.Style)
+            Next
+        Next
+        target.DefaultCellStyle = New DataGridViewCellStyle(source.DefaultCellStyle)
+        target.ColumnHeadersDefaultCellStyle = New DataGridViewCellStyle(source.ColumnHeadersDefaultCellStyle)
+        target.AlternatingRowsDefaultCellStyle = New DataGridViewCellStyle(source.AlternatingRowsDefaultCellStyle)
+        target.GridColor = source.GridColor
+    End Sub
+
+    ''' <summary>是否为已安装的打印机(不区分大小写)</summary>
+    Public Function IsValidPrinterName(ByVal printername As String) As Boolean
+        For Each p As String In Printing.PrinterSettings.InstalledPrinters
+            If String.Compare(p, printername, True) = 0 Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>列名columnname是否在以“;”分隔的汇总列列表hzcolumns中</summary>
+    Public Function IsHzColumn(ByVal hzcolumns As String, ByVal columnname As String) As Boolean
+        Return Split(hzcolumns & "", ";").Contains(columnname)
+    End Function
+
+    ''' <summary>创建(已有时修改)打印机printername的自定义纸张，宽高以毫米为单位；打印机名为空时用默认打印机</summary>
+    Public Sub CreatePaper(ByVal printername As String, ByVal papername As String, ByVal width As Integer, ByVal height As Integer)
+        definepaper.SetPrintForm(printername, papername, width, height)
+    End Sub
+
+    ''' <summary>打印机printername是否有名为papername的纸张(标准纸张或自定义纸张)</summary>
+    Public Function IsValidPaper(ByVal printername As String, ByVal papername As String) As Boolean
+        Return definepaper.GetPrintForm(printername, papername) IsNot Nothing
+    End Function
+End Module
