@@ -36,11 +36,20 @@ Public Class MainForm
         grid.ColHeaderTreeView = headertree
         Controls.Add(grid)
         Controls.Add(buttons)
+        AddButton("导出Excel", AddressOf ExportExcel)
     End Sub
 
     Private Sub AddButton(ByVal caption As String, ByVal job As EventHandler)
         Dim b As New Button With {.Text = caption, .AutoSize = True}
         AddHandler b.Click, job
         buttons.Controls.Add(b)
+    End Sub
+
+    Private Sub ExportExcel(ByVal sender As Object, ByVal e As EventArgs)
+        Using dlg As New SaveFileDialog With {.Filter = "Excel 文件 (*.xls)|*.xls", .FileName = "工资表.xls"}
+            If dlg.ShowDialog(Me) = DialogResult.OK AndAlso DGVtoExcel.DGVToExcel(grid, headertree, "职员工资表", dlg.FileName, "单位：元", "制表：财务部") Then
+                MsgBox("已导出到 " & dlg.FileName)
+            End If
+        End Using
     End Sub
 End Class
