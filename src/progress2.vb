@@ -7,7 +7,7 @@ Public Class progress2
 
     Public Sub New()
         Text = "请稍侯"
-        FormBorderStyle = Windows.Forms.FormBorderStyle.FixedToolWindow
+        FormBorderStyle = FormBorderStyle.FixedToolWindow
         ControlBox = False
         ShowInTaskbar = False
         StartPosition = FormStartPosition.CenterScreen
