@@ -616,10 +616,7 @@ Partial Public Class WebPrint
         End If
     End Sub
     Public Sub SetPaperMargins(ByVal leftmargin As Integer, ByVal rightmargin As Integer, ByVal topmargin As Integer, ByVal bottommargin As Integer)
-        mypapermargin.Left = leftmargin
-        mypapermargin.Top = topmargin
-        mypapermargin.Bottom = bottommargin
-        mypapermargin.Right = rightmargin
+        mypapermargin = New Printing.Margins(leftmargin, rightmargin, topmargin, bottommargin)
     End Sub
     <Description("设置打印纸张类型")> _
     Public Property PaperKind() As Printing.PaperKind
@@ -923,6 +920,7 @@ Partial Public Class WebPrint
         WebPreview = New WebPrintShow() '防止反复打印时多次使用后两个窗体出错
         WebPreview.Visible = False
         WebPreview.Text = Me.WindowTitle
+        WebPreview.myp.DocumentName = mydocumentname
         WebPreview.thepaperkind = Me.sourcepaperkind
         WebPreview.mypapername = Me.PaperName
         WebPreview.mypapermargin = Me.sourcepapermargin
