@@ -61,6 +61,24 @@ Public Class Range
         End Get
     End Property
 
+    ''' <summary>The block around the range up to the first empty rows and columns on each side, as Excel finds it.</summary>
+    Public ReadOnly Property CurrentRegion As Range
+        Get
+            Dim filled = Sheet.CellTable.Where(Function(e) Convert.ToString(e.Value.Value) <> "").Select(Function(e) e.Key).OrderBy(Function(k) k.Row).ThenBy(Function(k) k.Col).ToList()
+            Dim r1 = Row1, c1 = Col1, r2 = Row2, c2 = Col2, grown = True
+            Do While grown
+                grown = False
+                For Each k In filled
+                    If k.Row >= r1 - 1 AndAlso k.Row <= r2 + 1 AndAlso k.Col >= c1 - 1 AndAlso k.Col <= c2 + 1 AndAlso (k.Row < r1 OrElse k.Row > r2 OrElse k.Col < c1 OrElse k.Col > c2) Then
+                        r1 = Math.Min(r1, k.Row) : r2 = Math.Max(r2, k.Row) : c1 = Math.Min(c1, k.Col) : c2 = Math.Max(c2, k.Col)
+                        grown = True
+                    End If
+                Next
+            Loop
+            Return New Range(Sheet, r1, c1, r2, c2)
+        End Get
+    End Property
+
     ''' <summary>Merges the range into one cell that keeps the upper-left value, as Excel does.</summary>
     Public Sub Merge()
         Sheet.Merges.RemoveAll(Function(m) m.Row1 <= Row2 AndAlso Row1 <= m.Row2 AndAlso m.Col1 <= Col2 AndAlso Col1 <= m.Col2)
@@ -91,30 +109,70 @@ Public Class Range
     End Sub
 End Class
 
+''' <summary>A range's font sets its cells' fonts; a chart element's font (title, axis, legend ...) keeps what is set
+''' for the drawing.</summary>
 Public Class Font
     Private ReadOnly range As Range
+    Friend FontName As String = "Arial", FontSize As Single = 10, FontBold, FontItalic, FontUnderline, FontStrikethrough As Boolean
 
     Friend Sub New(range As Range)
         Me.range = range
     End Sub
 
+    Friend Sub New()
+    End Sub
+
     Public WriteOnly Property Name As Object
         Set(value As Object)
-            range.ForEachCell(Sub(cell) cell.FontName = value)
+            FontName = CStr(value)
+            range?.ForEachCell(Sub(cell) cell.FontName = value)
         End Set
     End Property
 
     Public WriteOnly Property Size As Object
         Set(value As Object)
-            range.ForEachCell(Sub(cell) cell.FontSize = value)
+            FontSize = CSng(value)
+            range?.ForEachCell(Sub(cell) cell.FontSize = value)
         End Set
     End Property
 
     Public WriteOnly Property Bold As Object
         Set(value As Object)
-            range.ForEachCell(Sub(cell) cell.FontBold = value)
+            FontBold = CBool(value)
+            range?.ForEachCell(Sub(cell) cell.FontBold = value)
         End Set
     End Property
+
+    Public WriteOnly Property Italic As Object
+        Set(value As Object)
+            FontItalic = CBool(value)
+        End Set
+    End Property
+
+    Public WriteOnly Property Underline As Object
+        Set(value As Object)
+            FontUnderline = CBool(value)
+        End Set
+    End Property
+
+    Public WriteOnly Property Strikethrough As Object
+        Set(value As Object)
+            FontStrikethrough = CBool(value)
+        End Set
+    End Property
+
+    ''' <summary>Excel's style names, such as "Bold Italic", set bold and italic.</summary>
+    Public WriteOnly Property FontStyle As Object
+        Set(value As Object)
+            FontBold = value.ToString().Contains("Bold")
+            FontItalic = value.ToString().Contains("Italic")
+        End Set
+    End Property
+
+    Friend Function ToDrawingFont() As Drawing.Font
+        Return New Drawing.Font(FontName, FontSize, CType(If(FontBold, Drawing.FontStyle.Bold, 0) Or If(FontItalic, Drawing.FontStyle.Italic, 0) Or
+                                If(FontUnderline, Drawing.FontStyle.Underline, 0) Or If(FontStrikethrough, Drawing.FontStyle.Strikeout, 0), Drawing.FontStyle))
+    End Function
 End Class
 
 Public Class Borders
@@ -131,16 +189,22 @@ Public Class Borders
     End Property
 End Class
 
+''' <summary>A side of a range's cells, or the border of a chart element (a legend), which keeps whether it is drawn.</summary>
 Public Class Border
     Private ReadOnly range As Range, index As XlBordersIndex
+    Friend Continuous As Boolean
 
     Friend Sub New(range As Range, index As XlBordersIndex)
         Me.range = range : Me.index = index
     End Sub
 
+    Friend Sub New()
+    End Sub
+
     Public WriteOnly Property LineStyle As Object
         Set(value As Object)
-            ForEachSide(Sub(cell, side) cell.LineStyle(side) = value)
+            Continuous = CInt(value) = XlLineStyle.xlContinuous
+            If range IsNot Nothing Then ForEachSide(Sub(cell, side) cell.LineStyle(side) = value)
         End Set
     End Property
 

@@ -1,7 +1,9 @@
-' Part of the Excel stand-in (see Application.vb): a workbook of one sheet.
+' Part of the Excel stand-in (see Application.vb): a workbook of one sheet and its chart sheets.
 Public Class Workbook
     Private ReadOnly owner As Workbooks
     Public ReadOnly Property ActiveSheet As New Worksheet
+    Public ReadOnly Property Charts As New Charts
+    Public Property Saved As Boolean
 
     Friend Sub New(owner As Workbooks)
         Me.owner = owner
@@ -12,7 +14,8 @@ Public Class Workbook
         IO.File.WriteAllText(CStr(Filename), ActiveSheet.ToHtml(), Text.Encoding.UTF8)
     End Sub
 
-    Public Sub Close()
+    ''' <summary>Closes the book without saving it (it has no file of its own to save to).</summary>
+    Public Sub Close(Optional SaveChanges As Object = Nothing)
         owner.Items.Remove(Me)
     End Sub
 End Class
