@@ -139,6 +139,81 @@ Public Module Module1
         target.GridColor = source.GridColor
     End Sub
 
+    ''' <summary>
+    ''' 把网页的GridView转换成DataGridView：每个字段一列(列名为绑定字段名，其他字段为标题)，标题文字，字段是否可见，各数据行的单元格文字
+    ''' (已HTML解码，空值的&amp;nbsp;为空串，模板字段为其中控件的文字)和行是否可见；GridView、标题行、数据行、交替行、各字段和各单元格中
+    ''' 设置了的颜色、字体、水平对齐，以及字段设置了的宽度(像素或磅)
+    ''' </summary>
+    Public Function ConvertGridViewToDGV(ByVal gv As Web.UI.WebControls.GridView) As DataGridView
+        Dim dgv As New DataGridView With {.AllowUserToAddRows = False}
+        SetWebStyle(gv.ControlStyle, dgv.DefaultCellStyle)
+        SetWebStyle(gv.RowStyle, dgv.DefaultCellStyle)
+        SetWebStyle(gv.AlternatingRowStyle, dgv.AlternatingRowsDefaultCellStyle)
+        SetWebStyle(gv.HeaderStyle, dgv.ColumnHeadersDefaultCellStyle)
+        If Not gv.BorderColor.IsEmpty Then dgv.GridColor = gv.BorderColor
+        '字段取自标题行(没有时取第一个数据行)的单元格，自动生成的列也在其中
+        Dim fieldrow As Web.UI.WebControls.GridViewRow = If(gv.HeaderRow, gv.Rows.Cast(Of Web.UI.WebControls.GridViewRow).FirstOrDefault())
+        If fieldrow IsNot Nothing Then
+            For Each fieldcell As Web.UI.WebControls.DataControlFieldCell In fieldrow.Cells
+                Dim field As Web.UI.WebControls.DataControlField = fieldcell.ContainingField
+                Dim col As DataGridViewColumn = dgv.Columns(dgv.Columns.Add(If(TypeOf field Is Web.UI.WebControls.BoundField, CType(field, Web.UI.WebControls.BoundField).DataField, field.HeaderText), field.HeaderText))
+                col.Visible = field.Visible
+                SetWebStyle(field.ItemStyle, col.DefaultCellStyle)
+                SetWebStyle(field.HeaderStyle, col.HeaderCell.Style)
+                Dim width As Single = WebUnitToPixels(If(field.ItemStyle.Width.IsEmpty, field.HeaderStyle.Width, field.ItemStyle.Width))
+                If width > 0 Then col.Width = CInt(width)
+            Next
+        End If
+        For Each row As Web.UI.WebControls.GridViewRow In gv.Rows
+            Dim newrow As DataGridViewRow = dgv.Rows(dgv.Rows.Add())
+            newrow.Visible = row.Visible
+            If row.ControlStyleCreated Then SetWebStyle(row.ControlStyle, newrow.DefaultCellStyle)
+            For i As Integer = 0 To Math.Min(row.Cells.Count, dgv.ColumnCount) - 1
+                Dim cell As Web.UI.WebControls.TableCell = row.Cells(i)
+                Dim text As String = If(cell.Text = "&nbsp;", "", Web.HttpUtility.HtmlDecode(cell.Text))
+                If text = "" Then text = String.Join("", cell.Controls.OfType(Of Web.UI.ITextControl).Select(Function(c) c.Text)).Trim()
+                newrow.Cells(i).Value = text
+                If cell.ControlStyleCreated Then SetWebStyle(cell.ControlStyle, newrow.Cells(i).Style)
+            Next
+        Next
+        Return dgv
+    End Function
+
+    ''' <summary>把网页样式webstyle中设置了的前景色、背景色、字体(在cellstyle原有字体上改)和水平对齐设到cellstyle上</summary>
+    Private Sub SetWebStyle(ByVal webstyle As Web.UI.WebControls.Style, ByVal cellstyle As DataGridViewCellStyle)
+        If Not webstyle.ForeColor.IsEmpty Then cellstyle.ForeColor = webstyle.ForeColor
+        If Not webstyle.BackColor.IsEmpty Then cellstyle.BackColor = webstyle.BackColor
+        Dim f As Web.UI.WebControls.FontInfo = webstyle.Font
+        If f.Name <> "" OrElse Not f.Size.IsEmpty OrElse f.Bold OrElse f.Italic OrElse f.Underline OrElse f.Strikeout Then
+            Dim basefont As Font = If(cellstyle.Font, Control.DefaultFont)
+            Dim size As Single = WebUnitToPixels(f.Size.Unit) * 72 / 96
+            Dim newfont As Font = SetFont(If(f.Name <> "", f.Name, basefont.Name), If(size > 0, size, basefont.SizeInPoints),
+                basefont.Style Or If(f.Bold, FontStyle.Bold, 0) Or If(f.Italic, FontStyle.Italic, 0) Or If(f.Underline, FontStyle.Underline, 0) Or If(f.Strikeout, FontStyle.Strikeout, 0))
+            If newfont IsNot Nothing Then cellstyle.Font = newfont
+        End If
+        If TypeOf webstyle Is Web.UI.WebControls.TableItemStyle Then
+            Select Case CType(webstyle, Web.UI.WebControls.TableItemStyle).HorizontalAlign
+                Case Web.UI.WebControls.HorizontalAlign.Left, Web.UI.WebControls.HorizontalAlign.Justify
+                    cellstyle.Alignment = DataGridViewContentAlignment.MiddleLeft
+                Case Web.UI.WebControls.HorizontalAlign.Center
+                    cellstyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+                Case Web.UI.WebControls.HorizontalAlign.Right
+                    cellstyle.Alignment = DataGridViewContentAlignment.MiddleRight
+            End Select
+        End If
+    End Sub
+
+    ''' <summary>网页长度的像素数：像素或磅，其他单位和未设置时为0</summary>
+    Private Function WebUnitToPixels(ByVal u As Web.UI.WebControls.Unit) As Single
+        Select Case u.Type
+            Case Web.UI.WebControls.UnitType.Pixel
+                Return CSng(u.Value)
+            Case Web.UI.WebControls.UnitType.Point
+                Return CSng(u.Value * 96 / 72)
+        End Select
+        Return 0
+    End Function
+
     ''' <summary>是否为已安装的打印机(不区分大小写)</summary>
     Public Function IsValidPrinterName(ByVal printername As String) As Boolean
         For Each p As String In Printing.PrinterSettings.InstalledPrinters

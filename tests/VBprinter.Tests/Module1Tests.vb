@@ -52,4 +52,30 @@ Public Class Module1Tests
         Assert.Equal(3, copy.Rows(0).Cells("c").Value)
         Assert.Equal(Color.Red, copy.Rows(0).Cells("c").Style.ForeColor)
     End Sub
+
+    ' A hidden field's column stays (hidden), so printing and charts leave it out as they do in a DataGridView.
+    <Fact>
+    Public Sub GridViewTextsColoursWidthsAndHiddenFieldsReachTheDataGridView()
+        Dim t As New Data.DataTable
+        t.Columns.Add("名称")
+        t.Columns.Add("金额", GetType(Integer))
+        t.Rows.Add("a<b", 10)
+        t.Rows.Add(Nothing, 20)
+        Dim gv As New Web.UI.WebControls.GridView With {.DataSource = t, .AutoGenerateColumns = False}
+        gv.HeaderStyle.BackColor = Color.Navy
+        gv.Columns.Add(New Web.UI.WebControls.BoundField With {.DataField = "名称", .HeaderText = "姓名"})
+        Dim amount As New Web.UI.WebControls.BoundField With {.DataField = "金额", .HeaderText = "金额(元)"}
+        amount.ItemStyle.ForeColor = Color.Red
+        amount.ItemStyle.Width = Web.UI.WebControls.Unit.Pixel(120)
+        gv.Columns.Add(amount)
+        gv.Columns.Add(New Web.UI.WebControls.BoundField With {.DataField = "金额", .HeaderText = "隐藏", .Visible = False})
+        gv.DataBind()
+        Dim dgv = ConvertGridViewToDGV(gv)
+        Assert.Equal({"姓名", "金额(元)", "隐藏"}, dgv.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
+        Assert.Equal({True, True, False}, dgv.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Visible))
+        Assert.Equal({"a<b", "10", "", "20"}, dgv.Rows.Cast(Of DataGridViewRow).SelectMany(Function(r) {r.Cells(0).Value, r.Cells(1).Value}))
+        Assert.Equal(120, dgv.Columns(1).Width)
+        Assert.Equal(Color.Red, dgv.Rows(0).Cells(1).InheritedStyle.ForeColor)
+        Assert.Equal(Color.Navy, dgv.ColumnHeadersDefaultCellStyle.BackColor)
+    End Sub
 End Class
