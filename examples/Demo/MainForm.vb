@@ -37,6 +37,7 @@ Public Class MainForm
         Controls.Add(grid)
         Controls.Add(buttons)
         AddButton("导出Excel", AddressOf ExportExcel)
+        AddButton("图表", AddressOf ShowChart)
     End Sub
 
     Private Sub AddButton(ByVal caption As String, ByVal job As EventHandler)
@@ -51,5 +52,17 @@ Public Class MainForm
                 MsgBox("已导出到 " & dlg.FileName)
             End If
         End Using
+    End Sub
+
+    ' 姓名 gives the categories, the three amounts the series; 部门 is hidden while the chart takes the grid (it leaves hidden columns out).
+    Private Sub ShowChart(ByVal sender As Object, ByVal e As EventArgs)
+        Dim chart As New ChartGraph With {.Title = "职员工资", .TitleX = "姓名", .TitleY = "金额(元)"}
+        grid.Columns("部门").Visible = False
+        chart.SetDataSource(grid)
+        grid.Columns("部门").Visible = True
+        Dim img = chart.GetChartImage()
+        Dim view As New Form With {.Text = "图表", .ClientSize = img.Size}
+        view.Controls.Add(New PictureBox With {.Image = img, .Dock = DockStyle.Fill})
+        view.Show(Me)
     End Sub
 End Class
