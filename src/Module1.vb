@@ -114,13 +114,9 @@ Public Module Module1
             If col.HeaderCell.HasStyle Then newcol.HeaderCell.Style = New DataGridViewCellStyle(col.HeaderCell.Style)
             target.Columns.Add(newcol)
         Next
-        '按显示顺序逐列移到最后。Mono只把DisplayIndex=列数排在所有列之后(范围内的值不挪动其他列)，.NET不接受此值，用列数-1
+        '按显示顺序逐列移到最后
         For Each col As DataGridViewColumn In source.Columns.Cast(Of DataGridViewColumn).OrderBy(Function(c) c.DisplayIndex)
-            Try
-                target.Columns(col.Index).DisplayIndex = target.ColumnCount
-            Catch ex As ArgumentOutOfRangeException
-                target.Columns(col.Index).DisplayIndex = target.ColumnCount - 1
-            End Try
+            MoveColumnLast(target.Columns(col.Index))
         Next
         For Each row As DataGridViewRow In source.Rows
             If row.IsNewRow Then Continue For
@@ -137,6 +133,15 @@ Public Module Module1
         target.ColumnHeadersDefaultCellStyle = New DataGridViewCellStyle(source.ColumnHeadersDefaultCellStyle)
         target.AlternatingRowsDefaultCellStyle = New DataGridViewCellStyle(source.AlternatingRowsDefaultCellStyle)
         target.GridColor = source.GridColor
+    End Sub
+
+    ''' <summary>把列的显示位置移到最后。Mono只把DisplayIndex=列数排在所有列之后(范围内的值不挪动其他列)，.NET不接受此值，用列数-1</summary>
+    Public Sub MoveColumnLast(ByVal col As DataGridViewColumn)
+        Try
+            col.DisplayIndex = col.DataGridView.ColumnCount
+        Catch ex As ArgumentOutOfRangeException
+            col.DisplayIndex = col.DataGridView.ColumnCount - 1
+        End Try
     End Sub
 
     ''' <summary>是否为已安装的打印机(不区分大小写)</summary>

@@ -1,11 +1,16 @@
-' 绘制文档示例：一个 VB2008Print，PrintDocument 中画两页，HeaderFooterOut 中输出页眉页脚。
+' 绘制文档示例：一个 VB2008Print，PrintDocument 中画两页，再在新页上打印示例表格(按部门分组小计)和部门树，
+' HeaderFooterOut 中输出页眉页脚。
 Public Class DrawDocumentForm
     Inherits Form
 
     Private WithEvents myp As New VB2008Print With {.Dock = DockStyle.Fill, .WaterMarkText = "VBprinter 示例", .WaterMarkFont = New Font("宋体", 48, FontStyle.Bold),
         .WaterMarkOpacity = 40, .IsDrawPageHeaderLine = True, .IsDrawPageFooterLine = True, .DocumentName = "绘制文档示例", .ShapeDepth = 6}
 
-    Sub New()
+    Private grid As DataGridView, headertree As TreeView
+
+    Sub New(ByVal grid As DataGridView, ByVal headertree As TreeView)
+        Me.grid = grid
+        Me.headertree = headertree
         Text = "绘制文档"
         Size = New Size(900, 700)
         Controls.Add(myp)
@@ -47,6 +52,19 @@ Public Class DrawDocumentForm
         myp.NewRow(6)
         myp.DrawDashLine(0, myp.Currenty, w, myp.Currenty, Color.Blue, 2, Drawing2D.DashStyle.Dash)
         myp.DrawArc(2, myp.Currenty + 1, 6, 4, Color.Purple, 3, 0, 270)
+
+        myp.NewPage()
+        myp.StartDo(grid, "部门", True, "部门", "基本工资;奖金;合计", True, False, bold, Color.DarkRed, Color.LightYellow, False, 1, "职员工资表", New Font("黑体", 18, FontStyle.Bold),
+                    "按部门小计", body, StringAlignment.Center, "1111", True, True, body, "单位：元", "", Date.Today.ToString("yyyy年M月"), body, "制表：财务部", "", "审核：",
+                    6, True, True, 2, 0, 1, True, 1, 0, False, 0, False, headertree,
+                    StringAlignment.Near, StringAlignment.Center, StringAlignment.Far, StringAlignment.Near, StringAlignment.Center, StringAlignment.Far, StringAlignment.Far)
+        myp.NewRow(1)
+        Dim depts As New TreeView With {.CheckBoxes = True}
+        For Each r As DataGridViewRow In grid.Rows
+            Dim d = If(depts.Nodes(CStr(r.Cells(1).Value)), depts.Nodes.Add(CStr(r.Cells(1).Value), CStr(r.Cells(1).Value)))
+            d.Nodes.Add(CStr(r.Cells(0).Value)).Checked = CInt(r.Cells(3).Value) > 400
+        Next
+        myp.PrintTreeView(depts, "各部门职员(勾选的奖金超过400)", New Font("黑体", 14, FontStyle.Bold), Color.Navy, 0, 0)
     End Sub
 
     Private Sub myp_HeaderFooterOut(ByVal pages As Integer, ByVal curpage As Integer) Handles myp.HeaderFooterOut

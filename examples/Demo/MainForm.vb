@@ -55,6 +55,6 @@ Public Class MainForm
     End Sub
 
     Private Sub DrawDocument(ByVal sender As Object, ByVal e As EventArgs)
-        Call New DrawDocumentForm().Show()
+        Call New DrawDocumentForm(grid, headertree).Show()
     End Sub
 End Class
