@@ -7,6 +7,8 @@
 Partial Public Class VB2008Print
     ''' <summary>表格文字与左右格线的距离，毫米</summary>
     Private Const GridTextInset As Single = 0.5F
+    ' DataGridViewContentAlignment 中表示居中、靠右、靠上、靠下的各位
+    Private Const CenterBits As Integer = 546, RightBits As Integer = 1092, TopBits As Integer = 7, BottomBits As Integer = 1792
     ''' <summary>树每下一层缩进的距离，毫米</summary>
     Private Const TreeIndent As Single = 6
 
@@ -87,14 +89,14 @@ Partial Public Class VB2008Print
     ''' 排序列 mysortcolumn(列名，按文本排序，mysorttype 为 True 时升序)；分组列 mygroupcolumn(列名，相邻同值的行为一组)；
     ''' 汇总列 myhzcolumns(以“;”分隔的列名)：每组后一行小计，最后一行合计(每组换新页 mygroupnewpage 时没有合计)，
     ''' 汇总行用 myhzfont、myhzforecolor、myhzbackcolor，数字按 SumNumberAlign 对齐；myaddrowid 在第一列前加行号列，
-    ''' myaddrownew 时每组行号从1重新编号，汇总行不占行号。autoformat 先自动调整列宽再调整行高。
+    ''' myaddrownew 时每组行号从1重新编号，汇总行不占行号。autoformat 先自动调整表格本身的列宽再调整行高。
     ''' printtype：1普通 2分栏(mycolumns 栏，栏间距 columnspace 为1/100厘米，lastpagemode 时最后一页各栏行数平均)
     ''' 3跨页(每页重复左边 fixedcols 列，含行号列) 4工资条(每行上面打印表头，条间距 linespace 为1/100厘米，printzero 为 False 时0不打印)。
     ''' ztitle、ftitle 为主、副标题(文字样式 mytitletextstyle、mysubtitlestyle，reppagetitle 时每页重复)；
     ''' tablel/m/r 为表格上方的左中右文字(topfont)，tableleft/middle/right 为表格下方的(bottomfont)，各有对齐方式，工资条不打印；
     ''' bgalignment 为表格在页面上的对齐；myborder 为四位边框串(左上右下)，线色为表格的 GridColor；
     ''' zoomtopaperwidth 时按纸张宽度缩放列宽，单元格文字放不下时缩小字体，最小到 minfontsize；autoresizerowheight 时行高增大到放得下文字；
-    ''' printbackcolor 时打印单元格背景色；columnheadertree 为多层表头。
+    ''' printbackcolor 时打印单元格背景色；columnheadertree 为多层表头；标题和表格上下文字用 TextColor。
     ''' </summary>
     Public Function StartDo(ByVal dgv As DataGridView, ByVal mysortcolumn As String, ByVal mysorttype As Boolean, ByVal mygroupcolumn As String, ByVal myhzcolumns As String, ByVal myaddrownew As Boolean, ByVal mygroupnewpage As Boolean,
                             ByVal myhzfont As Font, ByVal myhzforecolor As Color, ByVal myhzbackcolor As Color, ByVal autoformat As Boolean, ByVal printtype As Integer, ByVal ztitle As String, ByVal ztitlefont As Font, ByVal ftitle As String, ByVal ftitlefont As Font,
@@ -326,11 +328,14 @@ Partial Public Class VB2008Print
         fore = st.ForeColor
         back = st.BackColor
         If c Is Nothing Then Return MakeFormat(StringAlignment.Center, StringAlignment.Center, False, False, False, False)
-        Dim a As Integer = st.Alignment
-        Dim h As StringAlignment = If((a And 546) <> 0, StringAlignment.Center, If((a And 1092) <> 0, StringAlignment.Far, StringAlignment.Near))
         Dim v As StringAlignment = StringAlignment.Center
-        If Not IsDGVCellValignmentCenter Then v = If((a And 7) <> 0, StringAlignment.Near, If((a And 1792) <> 0, StringAlignment.Far, StringAlignment.Center))
-        Return MakeFormat(h, v, st.WrapMode = DataGridViewTriState.True, False, False, False)
+        If Not IsDGVCellValignmentCenter Then v = If((st.Alignment And TopBits) <> 0, StringAlignment.Near, If((st.Alignment And BottomBits) <> 0, StringAlignment.Far, StringAlignment.Center))
+        Return MakeFormat(HAlign(st.Alignment), v, st.WrapMode = DataGridViewTriState.True, False, False, False)
+    End Function
+
+    ''' <summary>单元格对齐方式的水平部分，未设置时靠左</summary>
+    Private Shared Function HAlign(ByVal a As DataGridViewContentAlignment) As StringAlignment
+        Return If((a And CenterBits) <> 0, StringAlignment.Center, If((a And RightBits) <> 0, StringAlignment.Far, StringAlignment.Near))
     End Function
 
     ''' <summary>表格的一格：底色(printbackcolor 时，白色不画，以免盖住水印和背景图片)、边框串的各边，文字左右离格线 GridTextInset，放不下时缩小到 MinFontSize</summary>
@@ -956,14 +961,13 @@ Partial Public Class VB2008Print
         For Each c As DataGridViewColumn In dgv.Columns.Cast(Of DataGridViewColumn).OrderBy(Function(x) x.DisplayIndex)
             j += 1
             sec = "第" & j & "列"
-            Dim a As Integer = c.DefaultCellStyle.Alignment
             w("名称", c.Name)
             w("显示的文本", c.HeaderText)
             w("是否打印[0-1]", flag(c.Visible))
             w("默认字体", ConvertFontToString(c.DefaultCellStyle.Font))
             w("默认前景色", ConvertColorToString(c.DefaultCellStyle.ForeColor))
             w("默认背景色", ConvertColorToString(c.DefaultCellStyle.BackColor))
-            w("文本对齐方式", If(a = 0, "未设置", If((a And 546) <> 0, "居中对齐", If((a And 1092) <> 0, "右对齐", "左对齐"))))
+            w("文本对齐方式", If(c.DefaultCellStyle.Alignment = DataGridViewContentAlignment.NotSet, "未设置", {"左对齐", "居中对齐", "右对齐"}(HAlign(c.DefaultCellStyle.Alignment))))
             w("文本允许换行", If(c.DefaultCellStyle.WrapMode = DataGridViewTriState.True, "允许", If(c.DefaultCellStyle.WrapMode = DataGridViewTriState.False, "不允许", "未设置")))
             w("列宽(毫米)", c.Width / measureg.DpiX * 25.4)
         Next
