@@ -56,7 +56,7 @@ Public Class MainForm
     End Sub
 
     Private Sub DrawDocument(ByVal sender As Object, ByVal e As EventArgs)
-        Call New DrawDocumentForm().Show()
+        Call New DrawDocumentForm(grid, headertree).Show()
     End Sub
 
     ' 姓名 gives the categories, the three amounts the series; 部门 is hidden while the chart takes the grid (it leaves hidden columns out).
