@@ -2,6 +2,8 @@
 ''' 网页控件共用的函数，以及WebPrint和它的预览窗体WebPrintShow共用的打印命令、要打印的表格和预览窗体
 ''' </summary>
 Public Module webModule
+    ''' <summary>WebPrint.EndDoc创建的预览窗体，SaveReport保存它的文档</summary>
+    Public WebPreview As WebPrintShow
     ''' <summary>WebPrint记下的打印命令，WebPrintShow按顺序执行</summary>
     Public myprintstring() As webprintcs
     ''' <summary>WebPrint.PrintTableFa记下的表格及打印时的设置，"table"命令的第2个参数是它的下标</summary>

@@ -73,7 +73,7 @@ Public Class DrawDocumentForm
     End Sub
 
     ' 示例自己画的图片
-    Private Shared Function Logo() As Bitmap
+    Friend Shared Function Logo() As Bitmap
         Dim bmp As New Bitmap(120, 120)
         Using g = Graphics.FromImage(bmp), b As New Drawing2D.LinearGradientBrush(New Rectangle(0, 0, 120, 120), Color.Gold, Color.OrangeRed, 45)
             g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias

@@ -6,7 +6,7 @@ Public Class VB2008PrintTests
     End Function
 
     ' The page as the preview shows it (100%, 96 dpi).
-    Private Shared Function Preview(ByVal p As VB2008Print) As Bitmap
+    Friend Shared Function Preview(ByVal p As VB2008Print) As Bitmap
         Return CType(CType(p.Controls.Find("PicPage", True)(0), PictureBox).Image, Bitmap)
     End Function
 
