@@ -214,6 +214,53 @@ Public Module Module1
         Return 0
     End Function
 
+    ''' <summary>
+    ''' 把网页的TreeView转换成字符串(Base64)：是否显示复选框showcheckbox，各节点按树的顺序的文字、是否选中和子节点。
+    ''' tree为Nothing时返回空串
+    ''' </summary>
+    Public Function ConvertWebTreeViewToString(ByVal tree As Web.UI.WebControls.TreeView, ByVal showcheckbox As Boolean) As String
+        If tree Is Nothing Then Return ""
+        Using ms As New IO.MemoryStream
+            Using w As New IO.BinaryWriter(ms, System.Text.Encoding.UTF8)
+                w.Write(showcheckbox)
+                WriteWebTreeNodes(tree.Nodes, w)
+            End Using
+            Return Convert.ToBase64String(ms.ToArray())
+        End Using
+    End Function
+
+    Private Sub WriteWebTreeNodes(ByVal nodes As Web.UI.WebControls.TreeNodeCollection, ByVal w As IO.BinaryWriter)
+        w.Write(nodes.Count)
+        For Each node As Web.UI.WebControls.TreeNode In nodes
+            w.Write(node.Text)
+            w.Write(node.Checked)
+            WriteWebTreeNodes(node.ChildNodes, w)
+        Next
+    End Sub
+
+    ''' <summary>ConvertWebTreeViewToString得到的字符串转换回TreeView(CheckBoxes为当时的showcheckbox)，空串返回Nothing</summary>
+    Public Function ConvertStringToTreeView(ByVal treestring As String) As TreeView
+        If treestring & "" = "" Then Return Nothing
+        Using r As New IO.BinaryReader(New IO.MemoryStream(Convert.FromBase64String(treestring)), System.Text.Encoding.UTF8)
+            Dim tree As New TreeView With {.CheckBoxes = r.ReadBoolean()}
+            ReadTreeNodes(tree.Nodes, r)
+            Return tree
+        End Using
+    End Function
+
+    Private Sub ReadTreeNodes(ByVal nodes As TreeNodeCollection, ByVal r As IO.BinaryReader)
+        For i As Integer = 1 To r.ReadInt32()
+            Dim node As TreeNode = nodes.Add(r.ReadString())
+            node.Checked = r.ReadBoolean()
+            ReadTreeNodes(node.Nodes, r)
+        Next
+    End Sub
+
+    ''' <summary>网页的TreeView转换成Windows的TreeView(不显示复选框)，Nothing返回Nothing</summary>
+    Public Function ConvertWebTreeToWindowsTree(ByVal tree As Web.UI.WebControls.TreeView) As TreeView
+        Return ConvertStringToTreeView(ConvertWebTreeViewToString(tree, False))
+    End Function
+
     ''' <summary>是否为已安装的打印机(不区分大小写)</summary>
     Public Function IsValidPrinterName(ByVal printername As String) As Boolean
         For Each p As String In Printing.PrinterSettings.InstalledPrinters
