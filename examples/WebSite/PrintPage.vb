@@ -8,6 +8,7 @@ Public Class PrintPage
     Private mainform As New HtmlForm
     Private grid As New GridView With {.AutoGenerateColumns = False}
     Private headertree As New TreeView
+    Private printer As New WebPrintServer
 
     ' The same sample pay rows and two-level header as the WinForms demo.
     Protected Overrides Sub OnInit(ByVal e As EventArgs)
@@ -34,6 +35,7 @@ Public Class PrintPage
         Controls.Add(New LiteralControl("<html><head><meta charset=""utf-8""><title>VBprinter 网页示例</title></head><body>"))
         mainform.Controls.Add(headertree)
         mainform.Controls.Add(grid)
+        mainform.Controls.Add(printer)
         Controls.Add(mainform)
         Controls.Add(New LiteralControl("</body></html>"))
     End Sub
@@ -42,10 +44,75 @@ Public Class PrintPage
     Protected Overrides Sub OnLoadComplete(ByVal e As EventArgs)
         MyBase.OnLoadComplete(e)
         Dim job As String = Request.QueryString("job")
+        ' 页眉页脚和预览窗口的设置，EndDoc时发给客户端
+        printer.WindowTitle = "三月""工资""报表" ' 引号在VBScript串中写成两个，客户端得到原样的标题
+        printer.DocumentName = "三月工资表"
+        printer.PageHeaderLeft = "VBprinter 网页示例"
+        printer.PageHeaderRight = "第[页码]页"
+        printer.PageFooterLeft = "服务器生成"
+        printer.PageHeaderFont = New Font("宋体", 9)
+        printer.PageFooterFont = New Font("宋体", 9)
+        printer.PageHeaderColor = Color.Gray
+        printer.IsDrawPageHeaderLine = True
+        printer.IsDrawPageFooterLine = True
         ' One Case per job.
         Select Case job
+            Case "doc"
+                printer.ShapeDepth = 6
+                printer.NewDoc()
+                printer.DrawText("三月工资表", New Font("宋体", 18, FontStyle.Bold), Color.Navy, 2)
+                printer.NewRow(printer.LastDrawTextHeight + 0.3F)
+                For Each s In {"单位：财务处", "制表：张三", "日期：2024-03-31"}
+                    printer.DrawCell(s, printer.PaperPrintWidth / 3, "1111", Color.Gray)
+                Next
+                printer.NewRow(printer.LastDrawTextHeight + 0.3F)
+                printer.DrawLine(0, printer.Currenty, printer.PaperPrintWidth, printer.Currenty, Color.DarkRed, 2)
+                printer.NewRow(0.5F)
+                printer.PrintGV(grid, "工资明细", New Font("宋体", 14, FontStyle.Bold), StringAlignment.Center, headertree)
+                printer.NewPage()
+                printer.PrintTreeView(headertree, "表头结构", True)
+                printer.EndDoc()
+            Case "report"
+                ' 网站的样例报表(第一次时用SaveReport做成)，或查询串file给的报表文件
+                Dim file As String = Request.QueryString("file")
+                If file Is Nothing Then
+                    file = "App_Data/样例.vbr"
+                    If Not IO.File.Exists(MapPath(file)) Then SaveSampleReport(MapPath(file))
+                End If
+                If Not printer.OpenReport(file, False, False) Then Say("没有这个报表文件：" & file)
+            Case "scheme"
+                ' 方案文件不存在时按表格创建
+                printer.NewDoc()
+                printer.PrintGVFa(grid, "App_Data/工资.ini", True, headertree)
+                printer.EndDoc()
             Case Else
-                mainform.Controls.AddAt(0, New LiteralControl("<p>没有这个作业：" & Server.HtmlEncode(job) & "</p>"))
+                Say("没有这个作业：" & job)
         End Select
+    End Sub
+
+    Private Sub Say(ByVal text As String)
+        mainform.Controls.AddAt(0, New LiteralControl("<p>" & Server.HtmlEncode(text) & "</p>"))
+    End Sub
+
+    ' OpenReport发给客户端的只有报表和打印选项，所以样例报表的页眉页脚画在报表的各页里
+    Private Shared Sub SaveSampleReport(ByVal file As String)
+        Dim report As New VB2008Print With {.ShapeDepth = 6}
+        Dim headerfooter = Sub(page As Integer)
+                               report.PrintHeader("VBprinter 样例报表", "", "第" & page & "页", Nothing, Color.Gray)
+                               report.PrintFooter("", "共2页 第" & page & "页", "", Nothing, Color.Gray)
+                           End Sub
+        report.NewDoc()
+        report.DrawText("样例报表", New Font("宋体", 18, FontStyle.Bold), Color.DarkGreen, 6)
+        report.NewRow(report.LastDrawTextHeight + 0.5F)
+        report.DrawText("这份报表由网页第一次打开它时用 VB2008Print.SaveReport 保存在网站的 App_Data 中。")
+        report.NewRow(1)
+        For Each s In {"一", "二", "三"}
+            report.DrawCell("第" & s & "格", 4, 1, "1111", Color.Black, StringAlignment.Center)
+        Next
+        headerfooter(1)
+        report.NewPage()
+        report.DrawText("第二页", New Font("宋体", 14), Color.DarkRed, 1)
+        headerfooter(2)
+        report.SaveReport(file)
     End Sub
 End Class
