@@ -1048,7 +1048,7 @@ Public Class WebPrintServer
     Public Function PrintGVgzt(ByVal gvToPrint As GridView,
         ByVal title As String, ByVal titleFont As Drawing.Font, Optional ByVal alignment As StringAlignment = StringAlignment.Near, Optional ByVal myborder As String = "1111", Optional ByVal zoomtopaperwidth As Boolean = False, Optional ByVal autoresizerowheight As Boolean = False, Optional ByVal minfontsize As Single = 0.0, Optional ByVal reppagetitle As Boolean = False, Optional ByVal linespace As Single = 30.0, Optional ByVal printzero As Boolean = False, Optional ByVal printbackcolor As Boolean = False, Optional ByVal titletextstyle As Integer = 0, Optional ByVal subtitlestyle As Integer = 0, Optional ByVal autoformat As Boolean = True, Optional ByVal columnheadertree As TreeView = Nothing) As Single
         Dim mygv As DataGridView = ConvertGridViewToDGV(gvToPrint)
-        myp.PrintDGVgzt(mygv, title, titleFont, alignment, myborder, zoomtopaperwidth, autoresizerowheight, minfontsize, reppagetitle, linespace, printzero, printbackcolor, titletextstyle, subtitlestyle, autoformat, ConvertWebTreeToWindowsTree(columnheadertree))
+        Return myp.PrintDGVgzt(mygv, title, titleFont, alignment, myborder, zoomtopaperwidth, autoresizerowheight, minfontsize, reppagetitle, linespace, printzero, printbackcolor, titletextstyle, subtitlestyle, autoformat, ConvertWebTreeToWindowsTree(columnheadertree))
     End Function
 
 
