@@ -184,6 +184,86 @@ Public Module Module1
         Return dgv
     End Function
 
+    ''' <summary>
+    ''' 把网页的GridView转换成字符串(Base64)：ConvertGridViewToDGV读到的表格的默认、标题、交替行样式和网格线颜色，各列的名称、标题、
+    ''' 宽度、可见和样式，各行的可见、样式和单元格的文字与样式(样式为前景色、背景色、字体和对齐)，以及GridView的单元格边距CellPadding
+    ''' </summary>
+    Public Function ConvertGridViewToString(ByVal gv As Web.UI.WebControls.GridView) As String
+        Dim dgv As DataGridView = ConvertGridViewToDGV(gv)
+        Using ms As New IO.MemoryStream
+            Using w As New IO.BinaryWriter(ms, System.Text.Encoding.UTF8)
+                w.Write(gv.CellPadding)
+                For Each style As DataGridViewCellStyle In {dgv.DefaultCellStyle, dgv.ColumnHeadersDefaultCellStyle, dgv.AlternatingRowsDefaultCellStyle}
+                    WriteCellStyle(style, w)
+                Next
+                w.Write(ConvertColorToString(dgv.GridColor))
+                w.Write(dgv.ColumnCount)
+                For Each col As DataGridViewColumn In dgv.Columns
+                    w.Write(col.Name)
+                    w.Write(col.HeaderText)
+                    w.Write(col.Width)
+                    w.Write(col.Visible)
+                    WriteCellStyle(col.DefaultCellStyle, w)
+                    WriteCellStyle(col.HeaderCell.Style, w)
+                Next
+                w.Write(dgv.RowCount)
+                For Each row As DataGridViewRow In dgv.Rows
+                    w.Write(row.Visible)
+                    WriteCellStyle(row.DefaultCellStyle, w)
+                    For Each cell As DataGridViewCell In row.Cells
+                        w.Write(cell.Value & "")
+                        WriteCellStyle(cell.Style, w)
+                    Next
+                Next
+            End Using
+            Return Convert.ToBase64String(ms.ToArray())
+        End Using
+    End Function
+
+    Private Sub WriteCellStyle(ByVal style As DataGridViewCellStyle, ByVal w As IO.BinaryWriter)
+        w.Write(ConvertColorToString(style.ForeColor))
+        w.Write(ConvertColorToString(style.BackColor))
+        w.Write(ConvertFontToString(style.Font))
+        w.Write(CInt(style.Alignment))
+    End Sub
+
+    ''' <summary>ConvertGridViewToString得到的字符串转换回DataGridView，cellpadding为单元格边距(未设置时为Padding.Empty)</summary>
+    Public Function ConvertStringToDGV(ByVal gridstring As String, ByRef cellpadding As Padding) As DataGridView
+        Dim dgv As New DataGridView With {.AllowUserToAddRows = False}
+        Using r As New IO.BinaryReader(New IO.MemoryStream(Convert.FromBase64String(gridstring)), System.Text.Encoding.UTF8)
+            cellpadding = New Padding(Math.Max(r.ReadInt32(), 0))
+            For Each style As DataGridViewCellStyle In {dgv.DefaultCellStyle, dgv.ColumnHeadersDefaultCellStyle, dgv.AlternatingRowsDefaultCellStyle}
+                ReadCellStyle(style, r)
+            Next
+            dgv.GridColor = ConvertStringToColor(r.ReadString())
+            For i As Integer = 1 To r.ReadInt32()
+                Dim name As String = r.ReadString()
+                Dim col As DataGridViewColumn = dgv.Columns(dgv.Columns.Add(name, r.ReadString()))
+                col.Width = r.ReadInt32()
+                col.Visible = r.ReadBoolean()
+                ReadCellStyle(col.DefaultCellStyle, r)
+                ReadCellStyle(col.HeaderCell.Style, r)
+            Next
+            For i As Integer = 1 To r.ReadInt32()
+                Dim row As DataGridViewRow = dgv.Rows(dgv.Rows.Add())
+                row.Visible = r.ReadBoolean()
+                ReadCellStyle(row.DefaultCellStyle, r)
+                For Each cell As DataGridViewCell In row.Cells
+                    cell.Value = r.ReadString()
+                    ReadCellStyle(cell.Style, r)
+                Next
+            Next
+        End Using
+        Return dgv
+    End Function
+
+    Private Sub ReadCellStyle(ByVal style As DataGridViewCellStyle, ByVal r As IO.BinaryReader)
+        style.ForeColor = ConvertStringToColor(r.ReadString())
+        style.BackColor = ConvertStringToColor(r.ReadString())
+        style.Font = ConvertStringToFont(r.ReadString())
+        style.Alignment = CType(r.ReadInt32(), DataGridViewContentAlignment)
+    End Sub
+
     ''' <summary>把网页样式webstyle中设置了的前景色、背景色、字体(在cellstyle原有字体上改)和水平对齐设到cellstyle上</summary>
     Private Sub SetWebStyle(ByVal webstyle As Web.UI.WebControls.Style, ByVal cellstyle As DataGridViewCellStyle)
         If Not webstyle.ForeColor.IsEmpty Then cellstyle.ForeColor = webstyle.ForeColor

@@ -9,6 +9,7 @@ Public Class PrintPage
     Private grid As New GridView With {.AutoGenerateColumns = False}
     Private headertree As New TreeView
     Private printer As New WebPrintServer
+    Private gvprinter As New WebGVPrintServer
 
     ' The same sample pay rows and two-level header as the WinForms demo.
     Protected Overrides Sub OnInit(ByVal e As EventArgs)
@@ -36,6 +37,7 @@ Public Class PrintPage
         mainform.Controls.Add(headertree)
         mainform.Controls.Add(grid)
         mainform.Controls.Add(printer)
+        mainform.Controls.Add(gvprinter)
         Controls.Add(mainform)
         Controls.Add(New LiteralControl("</body></html>"))
     End Sub
@@ -55,6 +57,16 @@ Public Class PrintPage
         printer.PageHeaderColor = Color.Gray
         printer.IsDrawPageHeaderLine = True
         printer.IsDrawPageFooterLine = True
+        ' WebGVPrintServer的打印设置，Print时随表格发给客户端
+        gvprinter.MainTitle = "三月工资表"
+        gvprinter.SubTitle = "单位：财务处"
+        gvprinter.TableFooterRight = "制表：张三"
+        gvprinter.PageHeaderLeft = "VBprinter 网页示例"
+        gvprinter.WindowTitle = "三月工资表预览"
+        gvprinter.PaperLandscape = True
+        gvprinter.WaterMarkText = "样稿"
+        gvprinter.IsAddRowID = True
+        gvprinter.SumColumns = "基本工资;奖金;合计"
         ' One Case per job.
         Select Case job
             Case "doc"
@@ -85,6 +97,27 @@ Public Class PrintPage
                 printer.NewDoc()
                 printer.PrintGVFa(grid, "App_Data/工资.ini", True, headertree)
                 printer.EndDoc()
+            Case "gvprint"
+                ' 带设置窗口打印，方案文件(不存在时按表格创建：纵向，水印“方案”)在设置窗口中读入
+                Dim scheme As String = MapPath("App_Data/工资表方案.ini")
+                If Not IO.File.Exists(scheme) Then
+                    Call New VB2008Print().CreateFa(scheme, ConvertGridViewToDGV(grid))
+                    WriteINI("水印设置", "内容", "方案", scheme)
+                End If
+                gvprinter.Print(grid, True, "App_Data/工资表方案.ini", headertree)
+            Case "gvdirect"
+                ' 不带设置窗口直接预览；查询串title可换主标题
+                gvprinter.MainTitle = If(Request.QueryString("title"), gvprinter.MainTitle)
+                gvprinter.Print(grid, False, headertree)
+            Case "gvexport"
+                ' 导出到客户端的文件：查询串file给的，或临时文件夹中的“三月工资表.xls”
+                gvprinter.ExportDGVToExcel(grid, "三月工资表", headertree, If(Request.QueryString("file"), IO.Path.Combine(IO.Path.GetTempPath(), "三月工资表.xls")))
+            Case "gvbackground"
+                ' 页面背景图片(第一次时画成网站的一个文件)
+                Dim image As String = MapPath("App_Data/背景.png")
+                If Not IO.File.Exists(image) Then SaveBackground(image)
+                gvprinter.SetPageBackGroundImage("App_Data/背景.png")
+                gvprinter.Print(grid, False, headertree)
             Case Else
                 Say("没有这个作业：" & job)
         End Select
@@ -92,6 +125,15 @@ Public Class PrintPage
 
     Private Sub Say(ByVal text As String)
         mainform.Controls.AddAt(0, New LiteralControl("<p>" & Server.HtmlEncode(text) & "</p>"))
+    End Sub
+
+    Private Shared Sub SaveBackground(ByVal file As String)
+        Using picture As New Bitmap(420, 594), g As Graphics = Graphics.FromImage(picture)
+            g.Clear(Color.Ivory)
+            g.DrawRectangle(New Pen(Color.Tan, 12), 6, 6, 408, 582)
+            g.DrawString("VBprinter", New Font("宋体", 40, FontStyle.Bold), Brushes.Wheat, 60, 260)
+            picture.Save(file, Imaging.ImageFormat.Png)
+        End Using
     End Sub
 
     ' OpenReport发给客户端的只有报表和打印选项，所以样例报表的页眉页脚画在报表的各页里
