@@ -728,7 +728,7 @@ Partial Public Class DataGridViewPrintSet
                 End Select
                 If dgvtoprint.Columns(curitem).HasDefaultCellStyle Then
                     ''读取默认样式中的字体
-                    columnfont.Font = CType(dgvtoprint.Columns(curitem).DefaultCellStyle.Font.Clone(), Font)
+                    columnfont.Font = dgvtoprint.Columns(curitem).DefaultCellStyle.Font
                     columnfont.ForeColor = dgvtoprint.Columns(curitem).DefaultCellStyle.ForeColor
                     columnfont.BackColor = dgvtoprint.Columns(curitem).DefaultCellStyle.BackColor
                 End If

@@ -3,6 +3,9 @@
 ''' 转换成的字符串可直接放进VBScript的字符串中：字体为“名称,字号(磅),样式”，颜色为ARGB整数(Color.Empty为空串)，图片为Base64。
 ''' </summary>
 Public Module Module1
+    ''' <summary>当前的表格打印设置对话框：DGVprint、WebGVPrint 打印时新建，预览窗口 showpreview 的“打印设置”按钮回到它</summary>
+    Public myPrintset As DataGridViewPrintSet
+
     Public Function ConvertColorToString(ByVal mycolor As Color) As String
         If mycolor.IsEmpty Then Return ""
         Return CStr(mycolor.ToArgb())
