@@ -40,6 +40,8 @@ Public Class MainForm
         AddButton("绘制文档", AddressOf DrawDocument)
         AddButton("图表", AddressOf ShowChart)
         AddButton("网页文档打印", AddressOf WebPrintDocument)
+        AddButton("表格打印", AddressOf PrintGrid)
+        AddButton("直接打印", AddressOf PrintGridNow)
     End Sub
 
     Private Sub AddButton(ByVal caption As String, ByVal job As EventHandler)
@@ -110,5 +112,22 @@ Public Class MainForm
         wp.DrawText("第二页：横向的新页，NewPage 的纸张方向参数为 1。", 0, 0)
         wp.DrawText("横向页面的可打印区域比纵向的宽，这一段文字限宽 20 厘米，写在上一行的下面，超过 20 厘米时自动折行。", , , 20)
         wp.EndDoc()
+    End Sub
+
+    Private Function NewGridPrint() As DGVprint
+        Return New DGVprint With {.MainTitle = "职员工资表", .SubTitle = "2024年3月", .TableHeaderRight = "单位：元", .TableFooterRight = "制表：财务部"}
+    End Function
+
+    ' The settings dialog first; its OK shows the preview.
+    Private Sub PrintGrid(ByVal sender As Object, ByVal e As EventArgs)
+        NewGridPrint().Print(grid, True, "", headertree)
+    End Sub
+
+    ' No dialog, no preview: straight to the default printer.
+    Private Sub PrintGridNow(ByVal sender As Object, ByVal e As EventArgs)
+        Dim p = NewGridPrint()
+        p.IsImmediatePrint = True
+        p.IsImmediatePrintShowPrintDialog = False
+        p.Print(grid, False, "", headertree)
     End Sub
 End Class
