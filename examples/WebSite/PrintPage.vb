@@ -98,10 +98,11 @@ Public Class PrintPage
                 printer.PrintGVFa(grid, "App_Data/工资.ini", True, headertree)
                 printer.EndDoc()
             Case "gvprint"
-                ' 带设置窗口打印，方案文件(不存在时按表格创建：纵向，水印“方案”)在设置窗口中读入
+                ' 带设置窗口打印，设置窗口读入方案文件(不存在时按表格创建：纵向，主标题和水印取自方案)
                 Dim scheme As String = MapPath("App_Data/工资表方案.ini")
                 If Not IO.File.Exists(scheme) Then
                     Call New VB2008Print().CreateFa(scheme, ConvertGridViewToDGV(grid))
+                    WriteINI("打印标题设置", "主标题", "三月工资表(方案)", scheme)
                     WriteINI("水印设置", "内容", "方案", scheme)
                 End If
                 gvprinter.Print(grid, True, "App_Data/工资表方案.ini", headertree)

@@ -26,6 +26,34 @@ Public Class WebGVPrintServerTests
         Return gv
     End Function
 
+    ' The job: the page sends its GridView, header tree and settings; WebGVPrintClient rebuilds them and prints through
+    ' DGVprint with no dialog. The preview's pages hold the titles, the two-level header, row numbers, every row, the
+    ' sums and the table footer; the window title, landscape paper and watermark come from the server too.
+    <Fact>
+    Public Sub DirectJobPreviewsTheServersGridUnderItsHeaderWithItsSettings()
+        Dim lines = ScriptHost.Read(ScriptHost.Fetch(site.Url("gvdirect")))
+        Assert.Equal({"CreateObject", "Print"}, lines.Select(Function(l) l.Method))
+        Assert.Equal("Vbprinter.WebGVPrintClient", lines(0).Arguments(0))
+        Dim report = "", title = "", landscape = False, watermark = ""
+        Dim driver = New ModalDriver().Step(Of showpreview)(
+            Sub(preview)
+                Dim p = preview.Controls.OfType(Of VB2008Print).Single()
+                report = Text.Encoding.UTF8.GetString(Convert.FromBase64String(p.SaveReportAsString()))
+                title = preview.Text
+                landscape = p.PaperLandscape
+                watermark = p.WaterMarkText
+                preview.Close()
+            End Sub)
+        driver.Run(Sub() ScriptHost.Run(lines))
+        Assert.Equal({"三月工资表预览", "True", "样稿"}, {title, CStr(landscape), watermark})
+        For Each s In {"三月工资表", "单位：财务处", "行号", "工资", "基本工资", "合计", "制表：张三", "119705", "131750"}
+            Assert.Contains(s, report)
+        Next
+        For i = 1 To 30
+            Assert.Contains("职员" & i.ToString("00"), report)
+        Next
+    End Sub
+
     <Fact>
     Public Sub GridViewStringRoundTripsValuesColoursWidthsAndPadding()
         Dim gv = PayGridView(2)
