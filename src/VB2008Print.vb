@@ -1380,8 +1380,8 @@ Public Class VB2008Print
     End Sub
 
     ''' <summary>
-    ''' 打印全部页。纸张按各页设置(Mono 的 CUPS 打印整个作业只用第一页的纸张和方向)；各页都横向时整个作业横向，
-    ''' 否则纵向，横向的页转90度打在纵向的纸上。
+    ''' 打印全部页。纸张按各页设置(Mono 的 CUPS 打印整个作业只用第一页的纸张)；纸一律纵向，横向的页转90度打在纸上
+    ''' (Mono 打横向作业时把第一页之后的各页转了向)。
     ''' showPrintDialog 时先让用户选打印机，选定的打印机成为当前打印机。
     ''' </summary>
     Private Sub PrintToPrinter(ByVal showPrintDialog As Boolean)
@@ -1390,7 +1390,6 @@ Public Class VB2008Print
         pd.DocumentName = DocumentName
         pd.PrinterSettings.PrinterName = GetCurrentPrinterName()
         pd.DefaultPageSettings.PaperSize = pages(0).Paper
-        pd.DefaultPageSettings.Landscape = pages.TrueForAll(Function(p) p.Landscape)
         If showPrintDialog Then
             Using dlg As New PrintDialog
                 dlg.Document = pd
@@ -1418,7 +1417,7 @@ Public Class VB2008Print
                                       g.ResetTransform() ' Mono 各页共用一个 Graphics，上一页的变换还在
                                       g.ScaleTransform(100 / 25.4F, 100 / 25.4F)
                                       g.TranslateTransform(-e.PageSettings.HardMarginX * 0.254F, -e.PageSettings.HardMarginY * 0.254F)
-                                      If pages(index).Landscape <> pd.DefaultPageSettings.Landscape Then
+                                      If pages(index).Landscape Then
                                           g.TranslateTransform(pages(index).Height, 0)
                                           g.RotateTransform(90)
                                       End If
