@@ -239,15 +239,14 @@ Public Class DGVprint
                     .dgvtoprint.ColumnHeadersHeight = headerheight
                 End If
             End If
-            ' 对话框和预览窗口以隐藏结束模式显示时，Mono 不恢复它们设为不可用的窗口
-            Dim enabledforms = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Enabled).ToList()
-            If isShowSettingDialog Then
-                .ShowDialog()
-            Else
-                .Show()
-                .start()
-            End If
-            enabledforms.ForEach(Sub(f) f.Enabled = True)
+            KeepFormsEnabled(Sub()
+                                 If isShowSettingDialog Then
+                                     .ShowDialog()
+                                 Else
+                                     .Show()
+                                     .start()
+                                 End If
+                             End Sub)
             .Dispose()
         End With
     End Sub

@@ -6,6 +6,16 @@ Public Module Module1
     ''' <summary>当前的表格打印设置对话框：DGVprint、WebGVPrint 打印时新建，预览窗口 showpreview 的“打印设置”按钮回到它</summary>
     Public myPrintset As DataGridViewPrintSet
 
+    ''' <summary>
+    ''' 运行 showjob(显示设置对话框或预览窗口)，再恢复此前可用的各窗口：模式窗口以隐藏结束时(设置对话框的确定、
+    ''' 预览窗口的“打印设置”)，Mono 不恢复它设为不可用的窗口
+    ''' </summary>
+    Public Sub KeepFormsEnabled(ByVal showjob As Action)
+        Dim enabledforms = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Enabled).ToList()
+        showjob()
+        enabledforms.ForEach(Sub(f) f.Enabled = True)
+    End Sub
+
     Public Function ConvertColorToString(ByVal mycolor As Color) As String
         If mycolor.IsEmpty Then Return ""
         Return CStr(mycolor.ToArgb())
