@@ -1203,6 +1203,7 @@ Public Class WebGVPrint
             End If
         End If
 
+        KeepFormsEnabled(Sub()
         If isShowSettingDialog = False Then
             myPrintset.Show()
             myPrintset.start()
@@ -1210,6 +1211,7 @@ Public Class WebGVPrint
             myPrintset.ShowDialog()
 
         End If
+        End Sub)
 
         myPrintset.Dispose()
 
@@ -1224,6 +1226,7 @@ Public Class WebGVPrint
         myprogress.Show()
         Application.DoEvents()
         Dim destinetable As DataGridView = New DataGridView
+        destinetable.AllowUserToAddRows = False
         Application.DoEvents()
         Dim web As WebParmHtml = New WebParmHtml(False)
         Dim webheader As TreeView = Nothing
