@@ -18,10 +18,11 @@ Partial Public Class VB2008Print
         Public Width As Single
     End Class
 
-    ''' <summary>表头单元格：文字和向下合并的层数；合并的各位置共用一个对象</summary>
+    ''' <summary>表头单元格：文字、向下合并的层数和字体颜色；合并的各位置共用一个对象</summary>
     Private Class GridHeaderCell
         Public Text As String
         Public Levels As Integer
+        Public Style As DataGridViewCellStyle
     End Class
 
     ''' <summary>要打印的一行：数据行(Source)或汇总行(Source 为 Nothing)，各列文字，行高(毫米)，是否一组的第一行</summary>
@@ -250,6 +251,7 @@ Partial Public Class VB2008Print
 
     ''' <summary>
     ''' 表头：有多层表头树且叶节点数等于列数时按 mytree 合并单元格，否则一层，文字为列标题；行号列占满各层。
+    ''' 各格用表格标题行的默认样式，叶节点(到最下层且只占一列)再按列标题单元格本身设了的样式。
     ''' 每层高为表格标题行高除以层数，autoresize 时增大到放得下文字。
     ''' </summary>
     Private Sub BuildGridHeader(ByVal job As GridJob, ByVal dgv As DataGridView, ByVal columnheadertree As TreeView, ByVal autoresize As Boolean)
@@ -272,6 +274,8 @@ Partial Public Class VB2008Print
                     If span > 0 Then cell = New GridHeaderCell With {.Text = t.GetNodeText(c.Index, level), .Levels = t.GetCellHeightLevels(c.Index, level)}
                 End If
                 If cell Is Nothing Then Continue For
+                cell.Style = New DataGridViewCellStyle With {.Font = job.HeaderFont, .ForeColor = job.HeaderFore, .BackColor = job.HeaderBack}
+                If c IsNot Nothing AndAlso span = 1 AndAlso level - 1 + cell.Levels >= levels Then cell.Style.ApplyStyle(c.HeaderCell.Style)
                 For a As Integer = level - 1 To Math.Min(levels, level - 1 + cell.Levels) - 1
                     For b As Integer = i To Math.Min(count, i + span) - 1
                         job.Header(a, b) = cell
@@ -290,7 +294,7 @@ Partial Public Class VB2008Print
                     If job.Header(a, e) IsNot cell Then Exit For
                     w += job.Cols(e).Width
                 Next
-                Dim h As Single = MeasureBox(cell.Text, job.HeaderFont, New SizeF(w - 2 * GridTextInset, Unbounded), HeaderFormat(), True, 0, 0).Height
+                Dim h As Single = MeasureBox(cell.Text, cell.Style.Font, New SizeF(w - 2 * GridTextInset, Unbounded), HeaderFormat(), True, 0, 0).Height
                 job.LevelHeight = Math.Max(job.LevelHeight, h / cell.Levels)
             Next
         Next
@@ -358,7 +362,7 @@ Partial Public Class VB2008Print
                     w += slice.Widths(k)
                     k += 1
                 Loop While k < slice.Cols.Count AndAlso cell IsNot Nothing AndAlso job.Header(a, slice.Cols(k)) Is cell
-                If top Then GridCell(job, cell.Text, New RectangleF(cx, y + a * job.LevelHeight, w, cell.Levels * job.LevelHeight), job.HeaderFont, job.HeaderFore, job.HeaderBack, HeaderFormat())
+                If top Then GridCell(job, cell.Text, New RectangleF(cx, y + a * job.LevelHeight, w, cell.Levels * job.LevelHeight), cell.Style.Font, cell.Style.ForeColor, cell.Style.BackColor, HeaderFormat())
                 cx += w
             Loop
         Next

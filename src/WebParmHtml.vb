@@ -102,7 +102,8 @@ Public Class WebParmHtml
             d1.Columns(i).SortMode = DataGridViewColumnSortMode.NotSortable
         Next
         ' Header row styling goes to the shared header default; the per-column header styles set
-        ' above take precedence over it.
+        ' above take precedence over it. With several header rows both are set again from the
+        ' header rows when the tree is built.
         SetStyle(mye, d1.ColumnHeadersDefaultCellStyle)
 
         '数据
@@ -200,6 +201,11 @@ Public Class WebParmHtml
 
             For i = 0 To mytoplevels - 1
                 mye = r1(i)
+                ' The header styles come from the header rows (the columns above were read from the
+                ' first data row): the first row gives the header default, each heading reaching the
+                ' last header row over one column gives that column's header cell style.
+                GetRowDefaultStyle(mye)
+                If i = 0 Then SetStyle(mye, d1.ColumnHeadersDefaultCellStyle)
                 mycell = mye.FirstChild
                 columncount = 0
                 Try
@@ -253,6 +259,7 @@ Public Class WebParmHtml
                         End If
                         myvalues(i, columncount, 1) = mycolspan
                         ttsource(i, columncount) = New TreeNode(myvalue)
+                        If i + myrowspan >= mytoplevels And mycolspan = 1 Then SetStyle(mycell, d1.Columns(columncount).HeaderCell.Style)
 
                         If i = 0 Then
                             mvt.Nodes.Add(ttsource(i, columncount))
