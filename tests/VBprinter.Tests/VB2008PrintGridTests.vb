@@ -41,23 +41,24 @@ Public Class VB2008PrintGridTests
                          Center, "1111", True, False, Nothing, "", "", "", Nothing, "", "", "", 0, True, False, 0, 0, 0, True, 1, 0, False, 0, False, tree, Near, Center, Far, Near, Center, Far, Far)
     End Function
 
-    ' Text items of each page: text and box (mm), in the order the report holds them.
-    Private Shared Function PageTexts(ByVal p As VB2008Print) As List(Of List(Of Tuple(Of String, RectangleF)))
-        Dim pages As New List(Of List(Of Tuple(Of String, RectangleF)))
+    ' Items of one kind (0 text, 3 filled box) on each page: text, box (mm) and colour, in the order the report holds them.
+    Friend Shared Function PageTexts(ByVal p As VB2008Print, Optional ByVal ofkind As Byte = 0) As List(Of List(Of Tuple(Of String, RectangleF, Color)))
+        Dim pages As New List(Of List(Of Tuple(Of String, RectangleF, Color)))
         Using r As New IO.BinaryReader(New IO.MemoryStream(Convert.FromBase64String(p.SaveReportAsString())), Text.Encoding.UTF8)
             r.ReadString()
             For i = 1 To r.ReadInt32()
                 r.ReadString()
                 r.ReadBytes(7 * 4 + 1)
-                Dim items As New List(Of Tuple(Of String, RectangleF))
+                Dim items As New List(Of Tuple(Of String, RectangleF, Color))
                 For j = 1 To r.ReadInt32()
                     Dim kind = r.ReadByte()
                     Dim box As New RectangleF(r.ReadSingle(), r.ReadSingle(), r.ReadSingle(), r.ReadSingle())
                     Dim text = r.ReadString()
                     r.ReadString()
-                    r.ReadBytes(4 * 10)
+                    Dim c = Color.FromArgb(r.ReadInt32())
+                    r.ReadBytes(4 * 9)
                     r.ReadBytes(r.ReadInt32())
-                    If kind = 0 Then items.Add(Tuple.Create(text, box))
+                    If kind = ofkind Then items.Add(Tuple.Create(text, box, c))
                 Next
                 pages.Add(items)
             Next
@@ -65,11 +66,11 @@ Public Class VB2008PrintGridTests
         Return pages
     End Function
 
-    Private Shared Function Lines(ByVal items As IEnumerable(Of Tuple(Of String, RectangleF))) As List(Of String)
+    Private Shared Function Lines(ByVal items As IEnumerable(Of Tuple(Of String, RectangleF, Color))) As List(Of String)
         Return items.GroupBy(Function(t) Math.Round(t.Item2.Y, 1)).OrderBy(Function(l) l.Key).Select(Function(l) String.Join("|", l.OrderBy(Function(t) t.Item2.X).Select(Function(t) t.Item1))).ToList()
     End Function
 
-    Private Shared Function Box(ByVal items As List(Of Tuple(Of String, RectangleF)), ByVal text As String) As RectangleF
+    Private Shared Function Box(ByVal items As List(Of Tuple(Of String, RectangleF, Color)), ByVal text As String) As RectangleF
         Return items.First(Function(t) t.Item1 = text).Item2
     End Function
 
