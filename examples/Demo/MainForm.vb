@@ -42,6 +42,8 @@ Public Class MainForm
         AddButton("网页文档打印", AddressOf WebPrintDocument)
         AddButton("表格打印", AddressOf PrintGrid)
         AddButton("直接打印", AddressOf PrintGridNow)
+        AddButton("网页表格打印", AddressOf PrintWebTable)
+        AddButton("网页表格导出", AddressOf ExportWebTable)
     End Sub
 
     Private Sub AddButton(ByVal caption As String, ByVal job As EventHandler)
@@ -50,12 +52,17 @@ Public Class MainForm
         buttons.Controls.Add(b)
     End Sub
 
-    Private Sub ExportExcel(ByVal sender As Object, ByVal e As EventArgs)
-        Using dlg As New SaveFileDialog With {.Filter = "Excel 文件 (*.xls)|*.xls", .FileName = "工资表.xls"}
-            If dlg.ShowDialog(Me) = DialogResult.OK AndAlso DGVtoExcel.DGVToExcel(grid, headertree, "职员工资表", dlg.FileName, "单位：元", "制表：财务部") Then
+    ' 选好文件名后 export 写出它，成功时告诉用户
+    Private Sub ExportTo(ByVal filename As String, ByVal export As Func(Of String, Boolean))
+        Using dlg As New SaveFileDialog With {.Filter = "Excel 文件 (*.xls)|*.xls", .FileName = filename}
+            If dlg.ShowDialog(Me) = DialogResult.OK AndAlso export(dlg.FileName) Then
                 MsgBox("已导出到 " & dlg.FileName)
             End If
         End Using
+    End Sub
+
+    Private Sub ExportExcel(ByVal sender As Object, ByVal e As EventArgs)
+        ExportTo("工资表.xls", Function(f) DGVtoExcel.DGVToExcel(grid, headertree, "职员工资表", f, "单位：元", "制表：财务部"))
     End Sub
 
     Private Sub DrawDocument(ByVal sender As Object, ByVal e As EventArgs)
@@ -129,5 +136,14 @@ Public Class MainForm
         p.IsImmediatePrint = True
         p.IsImmediatePrintShowPrintDialog = False
         p.Print(grid, False, "", headertree)
+    End Sub
+
+    ' 网页中的表格(两行表头)按它本身的样式交给 WebGVPrint：先是设置对话框，确定后预览
+    Private Sub PrintWebTable(ByVal sender As Object, ByVal e As EventArgs)
+        Call New WebGVPrint With {.IsUseTableStyle = True, .SubTitle = "2024年3月"}.Print(PayTableHtml(20), True, 2)
+    End Sub
+
+    Private Sub ExportWebTable(ByVal sender As Object, ByVal e As EventArgs)
+        ExportTo("网页工资表.xls", Function(f) New WebGVPrint().ExportGVtoExcel(PayTableHtml(20), "", 2, f))
     End Sub
 End Class
