@@ -227,7 +227,7 @@ Partial Public Class VB2008Print
             job.Rows.Add(New GridRow With {.Source = r, .Texts = texts, .NewGroup = newgroup})
         Next
         If Not issum.Contains(True) Then Return
-        If groupcolumn <> "" Then job.Rows.Add(SumRow(job, "小计", groupsums, issum))
+        If group IsNot Nothing AndAlso groupcolumn <> "" Then job.Rows.Add(SumRow(job, "小计", groupsums, issum))
         If Not job.GroupNewPage Then job.Rows.Add(SumRow(job, "合计", totals, issum))
     End Sub
 

@@ -555,8 +555,7 @@ Public Class VB2008Print
             curIndex = pages.Count - 1
         End Try
         If IsImmediatePrintNotPreview Then
-            PrintToPrinter(IsImmediatePrintNotPreviewShowPrintDialog)
-            RaiseEvent EndPrintToPrinter()
+            If PrintToPrinter(IsImmediatePrintNotPreviewShowPrintDialog) Then RaiseEvent EndPrintToPrinter()
         Else
             ShowPage(0)
         End If
@@ -756,7 +755,7 @@ Public Class VB2008Print
     End Function
 
     ''' <summary>
-    ''' 量文字(毫米)。在 1/100 毫米的尺度上量：libgdiplus 把量得的尺寸取成整数。
+    ''' 量文字(毫米)。在 1/100 毫米的尺度上量：libgdiplus 把量得的尺寸取成整数；宽高各加一个单位，按量得的框排时每行都放得下(LineLimit 不丢行)。
     ''' </summary>
     Private Function MeasureMM(ByVal text As String, ByVal myf As Font, ByVal layout As SizeF, ByVal myformat As StringFormat, ByRef charactersFitted As Integer, ByRef linesFilled As Integer) As SizeF
         Dim t As String = If(text = "", " ", text)
@@ -769,7 +768,7 @@ Public Class VB2008Print
             charactersFitted = 0
             Return New SizeF(0, s.Height / 100)
         End If
-        Return New SizeF((s.Width + 1) / 100, s.Height / 100)
+        Return New SizeF((s.Width + 1) / 100, (s.Height + 1) / 100)
     End Function
 
     ''' <summary>量文字或单元格(cell 为 True 时加上 CellMargin)，版面和结果都是毫米</summary>
@@ -1382,10 +1381,10 @@ Public Class VB2008Print
     ''' <summary>
     ''' 打印全部页。纸张按各页设置(Mono 的 CUPS 打印整个作业只用第一页的纸张)；纸一律纵向，横向的页转90度打在纸上
     ''' (Mono 打横向作业时把第一页之后的各页转了向)。
-    ''' showPrintDialog 时先让用户选打印机，选定的打印机成为当前打印机。
+    ''' showPrintDialog 时先让用户选打印机，选定的打印机成为当前打印机。送到打印机时返回 True。
     ''' </summary>
-    Private Sub PrintToPrinter(ByVal showPrintDialog As Boolean)
-        If pages.Count = 0 Then Return
+    Private Function PrintToPrinter(ByVal showPrintDialog As Boolean) As Boolean
+        If pages.Count = 0 Then Return False
         Dim pd As New Printing.PrintDocument
         pd.DocumentName = DocumentName
         pd.PrinterSettings.PrinterName = GetCurrentPrinterName()
@@ -1394,13 +1393,13 @@ Public Class VB2008Print
             Using dlg As New PrintDialog
                 dlg.Document = pd
                 dlg.UseEXDialog = True
-                If dlg.ShowDialog() <> DialogResult.OK Then Return
+                If dlg.ShowDialog() <> DialogResult.OK Then Return False
             End Using
             printerName = pd.PrinterSettings.PrinterName
         End If
         If IsShowMessageIfPrinterNotSupportPaper Then
             Dim missing As String = MissingPaper(pd.PrinterSettings)
-            If missing <> "" AndAlso MsgBox("打印机 " & pd.PrinterSettings.PrinterName & " 不支持纸张 " & missing & "，是否继续打印？", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Return
+            If missing <> "" AndAlso MsgBox("打印机 " & pd.PrinterSettings.PrinterName & " 不支持纸张 " & missing & "，是否继续打印？", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Return False
         End If
         If IsShowPrintStatusDialog Then
             pd.PrintController = New PrintControllerWithStatusDialog(New Printing.StandardPrintController, DocumentName)
@@ -1427,10 +1426,12 @@ Public Class VB2008Print
                                   End Sub
         Try
             pd.Print()
+            Return True
         Catch ex As Exception
             ShowError("打印失败：" & ex.Message)
+            Return False
         End Try
-    End Sub
+    End Function
 
     ''' <summary>打印机纸张中找不到(按尺寸，差2以内)的第一种文档纸张名，都有时为空串</summary>
     Private Function MissingPaper(ByVal ps As Printing.PrinterSettings) As String

@@ -220,9 +220,9 @@ Public Class WebParmHtml
                             ' When the header cell above this column has a rowspan above 1, it
                             ' also covers this level. The slot then gets the placeholder text,
                             ' keeps the remaining colspan, takes the rowspan minus one and reuses
-                            ' the same tree node. The column counter then jumps past the covered
-                            ' columns, and past each next column covered so, before this cell is
-                            ' placed. mycolumcount only holds that
+                            ' the same tree node. The column counter then steps through each
+                            ' column the heading above covers, and each next column covered so,
+                            ' before this cell is placed. mycolumcount only holds that
                             ' rowspan here. Example: a rowspan 2 cell at column 0 of level 0 puts
                             ' a placeholder with rowspan 1 in column 0 of level 1, and the first
                             ' cell of level 1 lands in column 1.
@@ -234,7 +234,7 @@ Public Class WebParmHtml
                                 myvalues(i, columncount, 2) = mycolumcount - 1
                                 ttsource(i, columncount) = ttsource(i - 1, columncount)
 
-                                columncount = columncount + myvalues(i - 1, columncount, 1)
+                                columncount = columncount + 1
                                 mycolumcount = myvalues(i - 1, columncount, 2)
                             Loop
                         End If

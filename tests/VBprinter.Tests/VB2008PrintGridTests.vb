@@ -190,6 +190,15 @@ Public Class VB2008PrintGridTests
         Assert.Equal(If(renumber, {1, 2, 3, 1, 2, 3, 1, 2, 3}, Enumerable.Range(1, 9).ToArray()), numbers)
     End Sub
 
+    ' An empty grid grouped with sums has no group: no 小计 row, only the 合计 row.
+    <Fact>
+    Public Sub AnEmptyGroupedGridPrintsNoSubtotal()
+        Dim g = PayGrid(0), p = NewPrint()
+        AddHandler p.PrintDocument, Sub() PrintPay(p, g)
+        p.InvalidatePreview()
+        Assert.Equal({"合计|0|0|0"}, Lines(PageTexts(p)(0)).Skip(2))
+    End Sub
+
     ' A scheme file with DataGridViewPrintSet.SaveFa's keys: its title, table header text, column order,
     ' hidden column, header text, grouping and sums are applied to a copy of the grid; a missing scheme is
     ' created from the grid when asked.

@@ -43,6 +43,18 @@ Public Class VB2008PrintTests
         Assert.Equal(p.SaveReportAsString(), q.SaveReportAsString())
     End Sub
 
+    ' An immediate print whose print dialog is cancelled sends nothing: no EndPrintToPrinter.
+    <Fact>
+    Public Sub CancelledImmediatePrintRaisesNoEndPrintToPrinter()
+        Dim p = NewPrint(), ended As Boolean
+        p.IsImmediatePrintNotPreview = True
+        p.IsImmediatePrintNotPreviewShowPrintDialog = True
+        AddHandler p.PrintDocument, Sub() p.DrawText("一")
+        AddHandler p.EndPrintToPrinter, Sub() ended = True
+        Call New ModalDriver().Step(Of Form)(Sub(f) f.Close()).Run(AddressOf p.InvalidatePreview)
+        Assert.False(ended)
+    End Sub
+
     <Fact>
     Public Sub CursorFlowsAndBreaksPages()
         Dim p = NewPrint()

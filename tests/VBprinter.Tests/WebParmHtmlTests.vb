@@ -23,11 +23,16 @@ Public Class WebParmHtmlTests
     End Sub
 
     ' 编号 covers all three header rows and 基本 the lower two: each heading goes under the one above its column.
+    ' 基本信息 spans two rows and two columns: each column it covers takes the heading below it.
     <Fact>
     Public Sub PutsEachHeadingUnderTheCellSpanningItsColumn()
         Parse("<table><tr><th rowspan=3>编号</th><th colspan=3>工资</th></tr><tr><th rowspan=2>基本</th><th colspan=2>津贴</th></tr>" &
               "<tr><th>交通</th><th>餐费</th></tr><tr><td>1</td><td>2</td><td>3</td><td>4</td></tr></table>", 3)
         Assert.Equal("编号,工资(基本,津贴(交通,餐费))", Texts(tree.Nodes))
+        Parse("<table><tr><th rowspan=3>姓名</th><th colspan=2 rowspan=2>基本信息</th><th colspan=2>成绩</th></tr><tr><th colspan=2>笔试</th></tr>" &
+              "<tr><th>年龄</th><th>性别</th><th>期中</th><th>期末</th></tr><tr><td>张三</td><td>19</td><td>男</td><td>88</td><td>92</td></tr></table>", 3)
+        Assert.Equal("姓名,基本信息(年龄,性别),成绩(笔试(期中,期末))", Texts(tree.Nodes))
+        Assert.Equal({"姓名", "年龄", "性别", "期中", "期末"}, grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
     End Sub
 
     ' Mono's MsgBox is a modal form: a WinForms timer, ticking inside its loop, notes its text and closes it.

@@ -111,4 +111,16 @@ Public Class WebPrintTests
         wp.DrawText("二")
         Assert.Equal(19.0, EndDoc(wp).PaperPrintWidth, 1)
     End Sub
+
+    ' A text drawn without a height gets a box its line fits: the preview replays it with LineLimit and draws it.
+    <Fact>
+    Public Sub DrawsATextWithoutHeightWhole()
+        Dim wp As New WebPrint
+        wp.NewDoc()
+        wp.SetTextFont("宋体", 20, 0)
+        wp.DrawText("宋体 20pt", 0, 0)
+        Dim page As Bitmap = Nothing
+        EndDoc(wp, Sub(p) page = New Bitmap(VB2008PrintTests.Preview(p)))
+        Assert.True(Ink(page, 0, 0, 4, 1))
+    End Sub
 End Class
