@@ -366,7 +366,7 @@ Partial Public Class DataGridViewPrintSet
         ' the first assignment puts this column at 2 and pushes the neighbour to 3, and the second
         ' assignment confirms 3. The grid order then matches the list order.
         mydisplayindex = Me.dgvtoprint.Columns(mytext).DisplayIndex
-        Me.dgvtoprint.Columns(mytext).DisplayIndex = Me.dgvtoprint.Columns(c11).DisplayIndex
+        SetDisplayIndex(Me.dgvtoprint.Columns(mytext), Me.dgvtoprint.Columns(c11).DisplayIndex)
         Me.dgvtoprint.Columns(c11).DisplayIndex = mydisplayindex
         ' The moved item is selected again so repeated clicks keep moving the same column.
         Me.C1.SelectedIndex = j - 1
@@ -409,7 +409,7 @@ Partial Public Class DataGridViewPrintSet
         ' Same swap as in the move-up handler. With this column at 2 and the neighbour at 3, the
         ' first assignment moves the neighbour to 2, and the second puts this column at 3.
         mydisplayindex = Me.dgvtoprint.Columns(mytext).DisplayIndex
-        Me.dgvtoprint.Columns(mytext).DisplayIndex = Me.dgvtoprint.Columns(c11).DisplayIndex
+        SetDisplayIndex(Me.dgvtoprint.Columns(mytext), Me.dgvtoprint.Columns(c11).DisplayIndex)
         Me.dgvtoprint.Columns(c11).DisplayIndex = mydisplayindex
         ' The moved item is selected again at its new position.
         Me.C1.SelectedIndex = j + 1

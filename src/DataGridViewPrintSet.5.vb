@@ -97,7 +97,7 @@ Partial Public Class DataGridViewPrintSet
             mystr = GetINI(section, "透明度", "128", myfile)
             mywatermarkopacity = Convert.ToByte(mystr)
             sytm.Value = mywatermarkopacity
-            mystr = GetINI(section, "前景颜色", "", myfile)
+            mystr = GetINI(section, "前景颜色", ConvertColorToString(Color.Black), myfile)
             '恢复前量颜色
             mywatermarkcolor = ConvertStringToColor(mystr)
             sytext.ForeColor = mywatermarkcolor
@@ -302,7 +302,7 @@ Partial Public Class DataGridViewPrintSet
                 maintitle.Font = CType(myfont.Clone(), Font)
                 ztitlefont = CType(myfont.Clone(), Font)
             End If
-            mystr = GetINI(section, "主标题前景颜色", "", myfile)
+            mystr = GetINI(section, "主标题前景颜色", ConvertColorToString(Color.Black), myfile)
             Dim fore As Color
             fore = ConvertStringToColor(mystr)
             maintitle.ForeColor = fore
@@ -455,7 +455,7 @@ Partial Public Class DataGridViewPrintSet
                 pagem.Font = CType(myfont.Clone(), Font)
                 pager.Font = CType(myfont.Clone(), Font)
             End If
-            mystr = GetINI(section, "前景颜色", "", myfile)
+            mystr = GetINI(section, "前景颜色", ConvertColorToString(Color.Black), myfile)
             fore = ConvertStringToColor(mystr)
             myheadercolor = fore
             pagel.ForeColor = fore
@@ -482,7 +482,7 @@ Partial Public Class DataGridViewPrintSet
                 pagemiddle.Font = CType(myfont.Clone(), Font)
                 pageright.Font = CType(myfont.Clone(), Font)
             End If
-            mystr = GetINI(section, "前景颜色", "", myfile)
+            mystr = GetINI(section, "前景颜色", ConvertColorToString(Color.Black), myfile)
             fore = ConvertStringToColor(mystr)
             myfootercolor = fore
             pageleft.ForeColor = fore
@@ -680,7 +680,7 @@ Partial Public Class DataGridViewPrintSet
                 dgvtoprint.Columns(ziduan).HeaderText = mystr
                 ' Display indexes are assigned from 0 upward in file order. Each assignment shifts
                 ' the other columns, but the final order still follows the order of the file.
-                dgvtoprint.Columns(ziduan).DisplayIndex = index
+                SetDisplayIndex(dgvtoprint.Columns(ziduan), index)
                 mystr = GetINI(section, "是否打印[0-1]", "1", myfile)
                 ' A column is hidden only when this key holds something other than "1". A missing
                 ' key leaves the column printed.

@@ -157,6 +157,13 @@ Public Module Module1
         End Try
     End Sub
 
+    ''' <summary>把列放到显示位置 index，其他列按原顺序让开(同 .NET 的 DisplayIndex 赋值；Mono 不理会范围内的值，故用 MoveColumnLast)</summary>
+    Public Sub SetDisplayIndex(ByVal col As DataGridViewColumn, ByVal index As Integer)
+        Dim others = col.DataGridView.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c IsNot col).OrderBy(Function(c) c.DisplayIndex).ToList()
+        MoveColumnLast(col)
+        others.Skip(index).ToList().ForEach(AddressOf MoveColumnLast)
+    End Sub
+
     ''' <summary>
     ''' 把网页的GridView转换成DataGridView：每个字段一列(列名为绑定字段名，其他字段为标题)，标题文字，字段是否可见，各数据行的单元格文字
     ''' (已HTML解码，空值的&amp;nbsp;为空串，模板字段为其中控件的文字)和行是否可见；GridView、标题行、数据行、交替行、各字段和各单元格中

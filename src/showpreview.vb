@@ -171,13 +171,20 @@ Public Class showpreview
     Private Sub DataGridViewPrint1_ZDYButtonClick() Handles DataGridViewPrint1.ZDYButtonClick
         Me.Visible = False
         myPrintset.isfirsttimeshow = False
-        ' Mono 的 ShowDialog 把其他窗口(连同隐藏的)都设为不可用，模式窗口以隐藏结束时并不恢复；不可用的窗口不能以模式显示
+        ' Mono 的 ShowDialog 把打开的窗口(连同隐藏的)都设为不可用，模式窗口以隐藏结束时并不恢复；不可用的窗口不能以模式显示。
+        ' 先 Show 过的设置对话框(不显示对话框就打印时)也在打开的窗口中，被它自己的 ShowDialog 设为不可用：显示时再设为可用
         myPrintset.Enabled = True
+        AddHandler myPrintset.VisibleChanged, AddressOf EnableShownSettings
         Try
             myPrintset.ShowDialog()
         Catch ex As Exception
             myPrintset.Visible = True
         End Try
+        RemoveHandler myPrintset.VisibleChanged, AddressOf EnableShownSettings
         Me.Enabled = True
+    End Sub
+
+    Private Sub EnableShownSettings(ByVal sender As Object, ByVal e As EventArgs)
+        If myPrintset.Visible Then myPrintset.Enabled = True
     End Sub
 End Class

@@ -23,11 +23,11 @@ Public Class DGVprintTests
         Assert.DoesNotContain("张三", report)
     End Sub
 
-    ' The preview's 打印设置 button brings the same dialog back (no longer first shown); its OK rebuilds the same preview
-    ' with the changed setting.
+    ' The preview's 打印设置 button brings the same dialog back (no longer first shown) usable, also when the print began
+    ' without it; its OK rebuilds the same preview with the changed setting.
     <Fact>
     Public Sub GoesFromThePreviewToTheDialogAndBack()
-        Dim first, second As showpreview, firsttime As Boolean = True, watermark = ""
+        Dim first, second As showpreview, firsttime As Boolean = True, usable As Boolean, watermark = ""
         Dim driver = New ModalDriver().Step(Of showpreview)(
             Sub(preview)
                 first = preview
@@ -35,6 +35,7 @@ Public Class DGVprintTests
             End Sub).Step(Of DataGridViewPrintSet)(
             Sub(d)
                 firsttime = d.isfirsttimeshow
+                usable = d.Enabled
                 CType(GetType(DataGridViewPrintSet).GetProperty("sytext", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d), TextBox).Text = "改过"
                 d.start()
             End Sub).Step(Of showpreview)(
@@ -45,6 +46,7 @@ Public Class DGVprintTests
             End Sub)
         driver.Run(Sub() Call New DGVprint().Print(ModalDriver.PayGrid(), False))
         Assert.False(firsttime)
+        Assert.True(usable)
         Assert.Same(first, second)
         Assert.Equal("改过", watermark)
     End Sub

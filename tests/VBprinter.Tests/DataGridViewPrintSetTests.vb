@@ -99,4 +99,42 @@ Public Class DataGridViewPrintSetTests
         Assert.Equal({text, aligntext, aligntext, aligntext, aligntext}, shown)
         Assert.Equal(New Object() {handedborder, align, align, align, align}, handed)
     End Sub
+    ' The first page's texts of the preview that the dialog's OK builds, after the dialog step act.
+    Private Shared Function Printed(ByVal scheme As String, ByVal isShowSettingDialog As Boolean, Optional ByVal act As Action(Of DataGridViewPrintSet) = Nothing) As List(Of Tuple(Of String, RectangleF, Color))
+        Dim texts As List(Of Tuple(Of String, RectangleF, Color)) = Nothing
+        Dim driver As New ModalDriver
+        If isShowSettingDialog Then driver.Step(Of DataGridViewPrintSet)(Sub(d)
+                                                                            If act IsNot Nothing Then act(d)
+                                                                            d.start()
+                                                                        End Sub)
+        driver.Step(Of showpreview)(Sub(p)
+                                        texts = VB2008PrintGridTests.PageTexts(p.Controls.OfType(Of VB2008Print).Single())(0)
+                                        p.Close()
+                                    End Sub)
+        driver.Run(Sub() Call New DGVprint().Print(ModalDriver.PayGrid(), isShowSettingDialog, scheme))
+        Return texts
+    End Function
+
+    ' The order the column list shows after 上移 (金额 over 部门), or the order a scheme stores, is the order that prints.
+    <Fact>
+    Public Sub PrintsTheColumnsInTheOrderOfTheList()
+        Dim scheme = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(scheme, IO.File.ReadAllText(ModalDriver.DataFile("pay.fa")).Replace("[第2列]", "[第X列]").Replace("[第3列]", "[第2列]").Replace("[第X列]", "[第3列]"))
+        Dim moved = Printed("", True, Sub(d)
+                                          Ctl(Of CheckedListBox)(d, "C1").SelectedIndex = 2
+                                          GetType(DataGridViewPrintSet).GetMethod("Button18_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {Nothing, EventArgs.Empty})
+                                      End Sub)
+        Dim stored = Printed(scheme, False)
+        IO.File.Delete(scheme)
+        Dim x = Function(texts As List(Of Tuple(Of String, RectangleF, Color)), text As String) texts.First(Function(t) t.Item1 = text).Item2.X
+        Assert.True(x(moved, "金额") < x(moved, "部门"))
+        Assert.True(x(stored, "工资额") < x(stored, "部门"))
+    End Sub
+
+    ' A scheme without colour keys prints its titles and table header text in the colour the dialog shows, not Color.Empty.
+    <Fact>
+    Public Sub PrintsTheTitlesOfASchemeWithoutColours()
+        Dim texts = Printed(ModalDriver.DataFile("paytable.fa"), False)
+        Assert.All({"方案标题", "方案副标题", "单位：元"}, Sub(s) Assert.Equal(Color.Black.ToArgb(), texts.First(Function(t) t.Item1 = s).Item3.ToArgb()))
+    End Sub
 End Class
