@@ -554,8 +554,9 @@ Public Class VB2008Print
             inHeaderFooter = False
             curIndex = pages.Count - 1
         End Try
-        If IsImmediatePrintNotPreview Then
-            If PrintToPrinter(IsImmediatePrintNotPreviewShowPrintDialog) Then RaiseEvent EndPrintToPrinter()
+        ' 立即打印取消了(没有送到打印机)时仍显示预览
+        If IsImmediatePrintNotPreview AndAlso PrintToPrinter(IsImmediatePrintNotPreviewShowPrintDialog) Then
+            RaiseEvent EndPrintToPrinter()
         Else
             ShowPage(0)
         End If

@@ -43,7 +43,7 @@ Public Class VB2008PrintTests
         Assert.Equal(p.SaveReportAsString(), q.SaveReportAsString())
     End Sub
 
-    ' An immediate print whose print dialog is cancelled sends nothing: no EndPrintToPrinter.
+    ' An immediate print whose print dialog is cancelled sends nothing: no EndPrintToPrinter; the preview shows the page.
     <Fact>
     Public Sub CancelledImmediatePrintRaisesNoEndPrintToPrinter()
         Dim p = NewPrint(), ended As Boolean
@@ -53,6 +53,7 @@ Public Class VB2008PrintTests
         AddHandler p.EndPrintToPrinter, Sub() ended = True
         Call New ModalDriver().Step(Of Form)(Sub(f) f.Close()).Run(AddressOf p.InvalidatePreview)
         Assert.False(ended)
+        Assert.NotNull(Preview(p))
     End Sub
 
     <Fact>
