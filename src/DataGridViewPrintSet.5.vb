@@ -503,9 +503,11 @@ Partial Public Class DataGridViewPrintSet
                 rightt.Font = CType(myfont.Clone(), Font)
                 rightm.Font = CType(myfont.Clone(), Font)
                 rightb.Font = CType(myfont.Clone(), Font)
+                myrightfont = CType(myfont.Clone(), Font)
             End If
-            mystr = GetINI(section, "前景颜色", "", myfile)
+            mystr = GetINI(section, "前景颜色", ConvertColorToString(Color.Black), myfile)
             fore = ConvertStringToColor(mystr)
+            myrightcolor = fore
             rightt.ForeColor = fore
             rightm.ForeColor = fore
             rightb.ForeColor = fore

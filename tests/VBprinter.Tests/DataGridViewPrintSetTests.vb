@@ -131,10 +131,18 @@ Public Class DataGridViewPrintSetTests
         Assert.True(x(stored, "工资额") < x(stored, "部门"))
     End Sub
 
-    ' A scheme without colour keys prints its titles and table header text in the colour the dialog shows, not Color.Empty.
+    ' A scheme's colours are those that print: a scheme without colour keys prints its titles and table header text in
+    ' the colour the dialog shows (black, not Color.Empty); pay.fa's right margin texts go to print in its red.
     <Fact>
-    Public Sub PrintsTheTitlesOfASchemeWithoutColours()
+    Public Sub PrintsTheColoursOfTheScheme()
         Dim texts = Printed(ModalDriver.DataFile("paytable.fa"), False)
         Assert.All({"方案标题", "方案副标题", "单位：元"}, Sub(s) Assert.Equal(Color.Black.ToArgb(), texts.First(Function(t) t.Item1 = s).Item3.ToArgb()))
+        Dim right As Color
+        Dim driver = New ModalDriver().Step(Of showpreview)(Sub(p)
+                                                              right = p.myrightcolor
+                                                              p.Close()
+                                                          End Sub)
+        driver.Run(Sub() Call New DGVprint().Print(ModalDriver.PayGrid(), False, ModalDriver.DataFile("pay.fa")))
+        Assert.Equal(Color.Red.ToArgb(), right.ToArgb())
     End Sub
 End Class
