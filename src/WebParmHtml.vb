@@ -209,21 +209,15 @@ Public Class WebParmHtml
                 mycell = mye.FirstChild
                 columncount = 0
                 Try
-                    Do While Not mycell Is Nothing
-                        Select Case mycell.TagName.ToUpper
-                            Case "TD", "TH"
-                            Case Else
-                                mycell = mycell.NextSibling
-                                Continue Do
-                        End Select
-                        If i > 0 Then
+                    Do
+                        If i > 0 AndAlso columncount < d1.ColumnCount Then
                             ' When the header cell above this column has a rowspan above 1, it
                             ' also covers this level. The slot then gets the placeholder text,
                             ' keeps the remaining colspan, takes the rowspan minus one and reuses
                             ' the same tree node. The column counter then steps through each
                             ' column the heading above covers, and each next column covered so,
-                            ' before this cell is placed. mycolumcount only holds that
-                            ' rowspan here. Example: a rowspan 2 cell at column 0 of level 0 puts
+                            ' before this cell is placed, and after the row's last cell.
+                            ' mycolumcount only holds that rowspan here. Example: a rowspan 2 cell at column 0 of level 0 puts
                             ' a placeholder with rowspan 1 in column 0 of level 1, and the first
                             ' cell of level 1 lands in column 1.
                             mycolumcount = myvalues(i - 1, columncount, 2)
@@ -235,9 +229,17 @@ Public Class WebParmHtml
                                 ttsource(i, columncount) = ttsource(i - 1, columncount)
 
                                 columncount = columncount + 1
+                                If columncount = d1.ColumnCount Then Exit Do
                                 mycolumcount = myvalues(i - 1, columncount, 2)
                             Loop
                         End If
+                        If mycell Is Nothing Then Exit Do
+                        Select Case mycell.TagName.ToUpper
+                            Case "TD", "TH"
+                            Case Else
+                                mycell = mycell.NextSibling
+                                Continue Do
+                        End Select
                         myvalue = Trim(mycell.InnerText & "")
                         myvalues(i, columncount, 0) = myvalue
                         myrowspanstr = Trim(mycell.GetAttribute("rowspan") & "")

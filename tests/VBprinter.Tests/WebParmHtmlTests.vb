@@ -33,6 +33,10 @@ Public Class WebParmHtmlTests
               "<tr><th>年龄</th><th>性别</th><th>期中</th><th>期末</th></tr><tr><td>张三</td><td>19</td><td>男</td><td>88</td><td>92</td></tr></table>", 3)
         Assert.Equal("姓名,基本信息(年龄,性别),成绩(笔试(期中,期末))", Texts(tree.Nodes))
         Assert.Equal({"姓名", "年龄", "性别", "期中", "期末"}, grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
+        Parse("<table><tr><th rowspan=3>姓名</th><th colspan=2>成绩</th><th colspan=2 rowspan=2>基本信息</th></tr><tr><th colspan=2>笔试</th></tr>" &
+              "<tr><th>期中</th><th>期末</th><th>年龄</th><th>性别</th></tr><tr><td>张三</td><td>88</td><td>92</td><td>19</td><td>男</td></tr></table>", 3)
+        Assert.Equal("姓名,成绩(笔试(期中,期末)),基本信息(年龄,性别)", Texts(tree.Nodes))
+        Assert.Equal({"姓名", "期中", "期末", "年龄", "性别"}, grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
     End Sub
 
     ' Mono's MsgBox is a modal form: a WinForms timer, ticking inside its loop, notes its text and closes it.
