@@ -217,9 +217,9 @@ Public Class WebParmHtml
                             ' the same tree node. The column counter then steps through each
                             ' column the heading above covers, and each next column covered so,
                             ' before this cell is placed, and after the row's last cell.
-                            ' mycolumcount only holds that rowspan here. Example: a rowspan 2 cell at column 0 of level 0 puts
-                            ' a placeholder with rowspan 1 in column 0 of level 1, and the first
-                            ' cell of level 1 lands in column 1.
+                            ' mycolumcount only holds that rowspan here. Example: a rowspan 2
+                            ' cell at column 0 of level 0 puts a placeholder with rowspan 1 in
+                            ' column 0 of level 1, and the first cell of level 1 lands in column 1.
                             mycolumcount = myvalues(i - 1, columncount, 2)
                             Do While mycolumcount > 1
 
