@@ -64,20 +64,21 @@ Public Class ChartGraph
 #End Region
 
 #Region "必须实现的函数"
+    Private mysafetyoptions As Integer = 0
     ''' <summary>
-    ''' Reports the same value for supported and enabled options whatever interface is asked about.
+    ''' Supports both options (untrusted caller 1, untrusted data 2) and reports as enabled only those the host set.
     ''' </summary>
     Public Sub GetInterfaceSafetyOptions(ByRef riid As System.Guid, ByRef supportedOptions As Integer, ByRef enabledOptions As Integer) Implements objsafe.IObjectSafety.GetInterfaceSafetyOptions
         supportedOptions = 3
-        enabledOptions = 3
+        enabledOptions = mysafetyoptions
 
     End Sub
 
     ''' <summary>
-    ''' Requested options are ignored, so GetInterfaceSafetyOptions keeps reporting the same values.
+    ''' Sets the options in optionSetMask to their bits in enabledOptions and keeps the others.
     ''' </summary>
     Public Sub SetInterfaceSafetyOptions(ByRef riid As System.Guid, ByVal optionSetMask As Integer, ByVal enabledOptions As Integer) Implements objsafe.IObjectSafety.SetInterfaceSafetyOptions
-        ' Do nothing just prevent function to be ambiguous
+        mysafetyoptions = (mysafetyoptions And Not optionSetMask) Or (enabledOptions And optionSetMask And 3)
 
     End Sub
 #End Region
@@ -511,8 +512,9 @@ Public Class ChartGraph
 			chart.ChartType = Me.ChartType
 			Dim rang As String = ""
             ' Used only when ChartWizard throws. It builds the range from the column and row
-            ' counts, e.g. 3 columns and 5 data rows give "A1:C6" (headers in row 1).
-            rang = CStr(Chr(Asc("A") + colcount - 1)) & CStr(itemcount + 1)
+            ' counts, e.g. 3 columns and 5 data rows give "A1:C6" and 28 columns "A1:AB6"
+            ' (headers in row 1).
+            rang = GetColChrByColIndex(colcount) & CStr(itemcount + 1)
             rang = "A1:" & rang
             chart.SetSourceData(book_sheet.Range(rang), )
         End Try
@@ -534,8 +536,8 @@ Public Class ChartGraph
         ' 分类Category轴   X轴
         Dim axis As Microsoft.Office.Interop.Excel.Axis
         ' The same axis variable is reused for the value axis below and for the tick-label fonts.
-        axis = CType(chart.Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlCategory, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary), Microsoft.Office.Interop.Excel.Axis)
         Try
+            axis = CType(chart.Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlCategory, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary), Microsoft.Office.Interop.Excel.Axis)
             If Me.TitleX = "" Then
                 axis.HasTitle = False
             Else
@@ -546,8 +548,8 @@ Public Class ChartGraph
         Catch ex As Exception
         End Try
         ' 数值  Y轴
-        axis = CType(chart.Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary), Microsoft.Office.Interop.Excel.Axis)
         Try
+            axis = CType(chart.Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary), Microsoft.Office.Interop.Excel.Axis)
             If Me.TitleY = "" Then
                 axis.HasTitle = False
             Else
@@ -570,11 +572,9 @@ Public Class ChartGraph
         End Try
 
 
-        ' Setting this outside a Try means an exception here leaves GetChartImage before the
-        ' workbook is closed.
-        chart.HasDataTable = Me.HasDataTable
+        ' A chart type without a data table (a pie) throws here, which skips only this step.
         Try
-
+            chart.HasDataTable = Me.HasDataTable
             SetFont(Me.myfont_datatable, chart.DataTable.Font)
         Catch ex As Exception
         End Try
@@ -627,11 +627,10 @@ Public Class ChartGraph
 		Dim serie As Microsoft.Office.Interop.Excel.Series
         Try
 			seriescollection = chart.SeriesCollection
-			' BarShape is set outside the inner Try. If it throws, the outer Catch ends the loop,
-			' and later series keep their label fonts unchanged.
+			' BarShape is set last in the inner Try: a chart type without bar shapes (any 2-D one)
+			' throws there after the label fonts are set, and the loop goes on.
 			For si = 1 To seriescollection.Count
 				serie = chart.SeriesCollection(si)
-				serie.BarShape = Me.mybarshape
 				Try
                     Dim datalabels As Microsoft.Office.Interop.Excel.DataLabels = serie.DataLabels
 					' Font_DataLabel reaches only labels that exist, so with no labels shown this
@@ -640,6 +639,7 @@ Public Class ChartGraph
 						Dim datalable As Microsoft.Office.Interop.Excel.DataLabel = serie.DataLabels(k)
 						SetFont(myfont_datalabel, datalable.Font)
 					Next
+					serie.BarShape = Me.mybarshape
 
 				Catch ex As Exception
 				End Try

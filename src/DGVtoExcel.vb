@@ -20,6 +20,7 @@ Public Module DGVtoExcel
             .TopMost = True
             .Visible = True
         End With
+        Dim myExcel As Excel.Application = Nothing
         Try
             frmProgress2.Label1.Text = "正在做导出前的准备，请稍侯……"
             '变动开始：2008-1-5
@@ -31,9 +32,9 @@ Public Module DGVtoExcel
             If tr.GetColumns() <> mydgv.ColumnCount Then
                 frmProgress2.Close()
                 frmProgress2.Dispose()
-                Return DGVToExcel(mydgv, title, , , )
+                Return DGVToExcel(mydgv, title, FileName, Tableheader, TableFooter)
             End If
-            Dim myExcel As New Excel.Application
+            myExcel = New Excel.Application
 
             myExcel.Visible = False
 
@@ -55,6 +56,7 @@ Public Module DGVtoExcel
             Next
             '不存在可视的列，则停止
             If j <= 0 Then
+                myExcel.Quit()
                 myExcel = Nothing
                 myBooks = Nothing
                 mySheets = Nothing
@@ -266,6 +268,7 @@ Public Module DGVtoExcel
             Return True
         Catch ex As Exception
             '变动结束
+            If myExcel IsNot Nothing Then myExcel.Quit()
             frmProgress2.Close()
             frmProgress2.Dispose()
             MsgBox("导出Excel文件时失败，错误原因是：" & ex.Message & vbCrLf & "请关注作者的下一版本，http://downloads.example/　，或者联系作者解决：author@mail.example , QQ 10000001")
@@ -290,8 +293,9 @@ Public Module DGVtoExcel
             .TopMost = True
             .Visible = True
         End With
+        Dim myExcel As Excel.Application = Nothing
         Try
-            Dim myExcel As New Excel.Application
+            myExcel = New Excel.Application
             frmProgress2.Label1.Text = "正在做导出前的准备，请稍侯……"
             Application.DoEvents()
             myExcel.Visible = False
@@ -315,6 +319,7 @@ Public Module DGVtoExcel
             '不存在可视的列，则停止
             If j <= 0 Then
 
+                myExcel.Quit()
                 myExcel = Nothing
                 myBooks = Nothing
                 mySheets = Nothing
@@ -468,6 +473,7 @@ Public Module DGVtoExcel
             frmProgress2.Dispose()
             Return True
         Catch ex As Exception
+            If myExcel IsNot Nothing Then myExcel.Quit()
             frmProgress2.Close()
             frmProgress2.Dispose()
             MsgBox("导出Excel文件时失败，错误原因是：" & ex.Message & vbCrLf & "请关注作者的下一版本，http://downloads.example/　，或者联系作者解决：author@webmail.example")
@@ -481,7 +487,7 @@ Public Module DGVtoExcel
     ''' <param name="colindex">列索引，从1开始</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function GetColChrByColIndex(ByVal colindex As Integer) As String
+    Friend Function GetColChrByColIndex(ByVal colindex As Integer) As String
         ' colindex is 1-based and must be at least 1; two letters cover 1 to 702 ("ZZ"). For
         ' example, 27 gives "AA", 52 gives "AZ" (remainder 0 means the letter is Z and the first
         ' letter steps back by one) and 53 gives "BA".

@@ -268,6 +268,7 @@ Partial Public Class DataGridViewPrintSet
         tablemiddle.Text = mytablemiddle
         tableright.Text = mytableright
         pageleft.Font = myfooterfont
+        pagemiddle.Font = myfooterfont
         pageright.Font = myfooterfont
         pagel.Font = myheaderfont
         pager.Font = myheaderfont

@@ -412,7 +412,7 @@ Partial Public Class DataGridViewPrintSet
         End If
 
         ' Out-of-range values are replaced by 128 before the byte conversion.
-        If sytm.Value > 256 Or sytm.Value < 0 Then
+        If sytm.Value > 255 Or sytm.Value < 0 Then
             mywatermarkopacity = 128
         Else
             mywatermarkopacity = CByte(sytm.Value)

@@ -427,8 +427,9 @@ Partial Public Class DataGridViewPrintSet
         '保证图像列不能作为分组，此外设计其它分组有关的
 
         If groupcolumn.SelectedItem & "" <> "" Then
-            Dim mygroupcolumn As String = groupcolumn.SelectedItem & ""
-            ' The group column is looked up in the grid by the text of the selected item.
+            ' The list shows header texts; the group column is looked up in the grid by the name of the
+            ' column whose header text is selected.
+            Dim mygroupcolumn As String = GetItemName(groupcolumn.SelectedItem & "")
             If TypeName(dgvtoprint.Columns(mygroupcolumn)) = "DataGridViewImageColumn" Then
                 MsgBox("错误，图像列不能作为分组列")
                 ' Setting the index to -1 raises this event again with no selected item, and the
@@ -586,7 +587,9 @@ Partial Public Class DataGridViewPrintSet
     Public Sub New()
         InitializeComponent()
         '记录屏幕DPI
-        PIXELSPERINCHX = Me.CreateGraphics().DpiX
+        Using g As Graphics = Me.CreateGraphics()
+            PIXELSPERINCHX = g.DpiX
+        End Using
     End Sub
 
 End Class

@@ -21,6 +21,8 @@ Public Class MulHeaderDataGridView
         End Get
         Set(ByVal value As TreeView)
             _ColHeaderTreeView = value
+            ' A new tree is measured again on the next header paint.
+            iNodeLevels = 0
             ' Lets the user resize the header height, which OnColumnHeadersHeightChanged turns
             ' into new band heights.
             ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.EnableResizing
@@ -189,11 +191,17 @@ Public Class MulHeaderDataGridView
         If node.Nodes.Count <= 0 Then
             ' DrawRectangle covers Height + 1 pixel rows, so the leaf border is shortened by one
             ' to end on the box's last row.
-            e.Graphics.DrawRectangle(New Pen(Me.GridColor), CInt(scRect.X), CInt(scRect.Y), CInt(scRect.Width), CInt(scRect.Height - 1))
+            e.Graphics.DrawRectangle(gridPen, CInt(scRect.X), CInt(scRect.Y), CInt(scRect.Width), CInt(scRect.Height - 1))
         Else
-            e.Graphics.DrawRectangle(New Pen(Me.GridColor), CInt(scRect.X), CInt(scRect.Y), CInt(scRect.Width), CInt(scRect.Height))
+            e.Graphics.DrawRectangle(gridPen, CInt(scRect.X), CInt(scRect.Y), CInt(scRect.Width), CInt(scRect.Height))
         End If
-        e.Graphics.DrawString(node.Text, e.CellStyle.Font, New SolidBrush(e.CellStyle.ForeColor), scRect, sr)
+        Using foreBrush As New SolidBrush(e.CellStyle.ForeColor)
+            e.Graphics.DrawString(node.Text, e.CellStyle.Font, foreBrush, scRect, sr)
+        End Using
+        nodeBrush.Dispose()
+        backC.Dispose()
+        gridPen.Dispose()
+        sr.Dispose()
         Dim firstnode As TreeNode = GetFirstNode(node)
 
         If firstnode Is Nothing Then Exit Sub

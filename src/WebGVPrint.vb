@@ -6,13 +6,15 @@ Public Class WebGVPrint
 
     Dim mydgvtoprint As DataGridView
 
+    Private mysafetyoptions As Integer = 0 '宿主(浏览器)设置了的安全选项
+
     Public Sub GetInterfaceSafetyOptions(ByRef riid As System.Guid, ByRef supportedOptions As Integer, ByRef enabledOptions As Integer) Implements objsafe.IObjectSafety.GetInterfaceSafetyOptions
         supportedOptions = 3
-        enabledOptions = 3
+        enabledOptions = mysafetyoptions
     End Sub
 
     Public Sub SetInterfaceSafetyOptions(ByRef riid As System.Guid, ByVal optionSetMask As Integer, ByVal enabledOptions As Integer) Implements objsafe.IObjectSafety.SetInterfaceSafetyOptions
-
+        mysafetyoptions = (mysafetyoptions And Not optionSetMask) Or (enabledOptions And optionSetMask And 3)
     End Sub
 
     Private mySumNumberAlign As StringAlignment = StringAlignment.Center
@@ -981,6 +983,7 @@ Public Class WebGVPrint
         Dim mytitle As String = web.ParaseHTML(tt, destinetable, webheader, tableheaderrows)
         myprogress.Close()
         myprogress.Dispose()
+        Dim mygiventitle As String = MainTitle '表格的标题只用于这次打印
         If MainTitle & "" = "" Then MainTitle = mytitle
 
 
@@ -991,7 +994,7 @@ Public Class WebGVPrint
             myprogress2.Label1.Text = "正在下载打印方案文件，请稍侯……"
             myprogress2.Show()
             Application.DoEvents()
-            If webModule.DownLoadFile(schemefile, localfilename) = True Then schemefile = localfilename Else schemefile = ""
+            If webModule.DownLoadFile(schemefile, localfilename) = True Then schemefile = localfilename Else schemefile = "" : My.Computer.FileSystem.DeleteFile(localfilename)
             myprogress2.Close()
             myprogress2.Dispose()
         End If
@@ -1082,7 +1085,7 @@ Public Class WebGVPrint
 
 
         Print(destinetable, isShowSettingDialog, schemefile, webheader)
-
+        MainTitle = mygiventitle
 
     End Sub
     Private Sub Print(ByVal DGVtoprint As DataGridView, Optional ByVal isShowSettingDialog As Boolean = True, Optional ByVal schemefilename As String = "", Optional ByVal tableheader As TreeView = Nothing)
@@ -1092,6 +1095,7 @@ Public Class WebGVPrint
         End If
         If DGVtoprint.Rows.Count <= 0 Or DGVtoprint.ColumnCount <= 0 Then
             MsgBox("要打印的表格没有数据，因此不能打印")
+            If My.Computer.FileSystem.FileExists(schemefilename) Then My.Computer.FileSystem.DeleteFile(schemefilename)
             Exit Sub
         End If        '新建一个Dgvprintset实例
         myPrintset = New DataGridViewPrintSet

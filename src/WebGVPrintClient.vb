@@ -10,13 +10,15 @@ Public Class WebGVPrintClient
     Inherits System.Windows.Forms.UserControl
     Implements IObjectSafety
 
+    Private mysafetyoptions As Integer = 0 '宿主(浏览器)设置了的安全选项
+
     Public Sub GetInterfaceSafetyOptions(ByRef riid As System.Guid, ByRef supportedOptions As Integer, ByRef enabledOptions As Integer) Implements objsafe.IObjectSafety.GetInterfaceSafetyOptions
         supportedOptions = 3
-        enabledOptions = 3
+        enabledOptions = mysafetyoptions
     End Sub
 
     Public Sub SetInterfaceSafetyOptions(ByRef riid As System.Guid, ByVal optionSetMask As Integer, ByVal enabledOptions As Integer) Implements objsafe.IObjectSafety.SetInterfaceSafetyOptions
-
+        mysafetyoptions = (mysafetyoptions And Not optionSetMask) Or (enabledOptions And optionSetMask And 3)
     End Sub
 
     Public Function ExportToExcel(ByVal s1 As String, ByVal s2 As String, ByVal s3 As String, ByVal s4 As String, ByVal s5 As String, ByVal s6 As String) As Boolean

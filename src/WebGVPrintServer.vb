@@ -1045,8 +1045,9 @@ Public Property PaperLandscape() As Boolean
             Exit Sub
         End If
 
-        ' A grid with no rows or no columns gets a message and no print script.
-        If GVtoprint.Rows.Count <= 0 Or GVtoprint.Columns.Count <= 0 Then
+        ' A grid with no rows or no columns gets a message and no print script. The columns are
+        ' counted in the first row, so automatically generated ones count too.
+        If GVtoprint.Rows.Count <= 0 OrElse GVtoprint.Rows(0).Cells.Count <= 0 Then
             ShowMsgBox("要打印的表格没有数据，因此不能打印")
             Exit Sub
         End If

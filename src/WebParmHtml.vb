@@ -75,8 +75,8 @@ Public Class WebParmHtml
         i = 0
         ' With several header rows, the grid columns come from the cells of the first row after
         ' the headers, because header rows may use colspan and have fewer cells. That row is read
-        ' again as the first data row below.
-        If headerlevels > 1 Then mye = r1(headerlevels)
+        ' again as the first data row below. A table with no row after the headers keeps the first.
+        If headerlevels > 1 And r1.Count > headerlevels Then mye = r1(headerlevels)
 
         d1.Columns.Clear()
         mycell = mye.FirstChild
@@ -133,10 +133,11 @@ Public Class WebParmHtml
                         If k = 0 Then
                             '是子表格跳过
                             myelements = mycell.GetElementsByTagName("TABLE")
-                            If myelements.Count > 0 Then Exit Try
+                            If myelements.Count > 0 Then Continue For
                             ' mycolumcount is the index of the grid row being filled. A grid row
                             ' is added only when a row's first cell is read, and a first cell
-                            ' holding a nested TABLE leaves the row out.
+                            ' holding a nested TABLE leaves the row out, so the next row fills
+                            ' the same grid row.
                             d1.RowCount = d1.RowCount + 1
                         End If
                         ' A row with more cells than grid columns throws here, and the inner Catch

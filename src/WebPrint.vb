@@ -179,10 +179,12 @@ Partial Public Class WebPrint
         Const INTERFACESAFE_FOR_UNTRUSTED_DATA As Integer = &H2
 
         supportedOptions = (INTERFACESAFE_FOR_UNTRUSTED_CALLER + INTERFACESAFE_FOR_UNTRUSTED_DATA)
-        enabledOptions = (INTERFACESAFE_FOR_UNTRUSTED_CALLER + INTERFACESAFE_FOR_UNTRUSTED_DATA)
+        enabledOptions = mysafetyoptions
     End Sub
+    Private mysafetyoptions As Integer = 0 '宿主(浏览器)设置了的安全选项
 
     Public Sub SetInterfaceSafetyOptions(ByRef riid As System.Guid, ByVal optionSetMask As Integer, ByVal enabledOptions As Integer) Implements objsafe.IObjectSafety.SetInterfaceSafetyOptions
+        mysafetyoptions = (mysafetyoptions And Not optionSetMask) Or (enabledOptions And optionSetMask And 3)
     End Sub
     <Description("设置或获取默认使用的打印纸张名称，注意，只有当PaperKind属性设置为Custom(0)时此属性才有效，该属性主要用于指定自定义纸张。")> _
     Public Property PaperName() As String
@@ -964,7 +966,7 @@ Partial Public Class WebPrint
         
     End Sub
     Private Function IsMarginDefault(ByVal lmargin As Single, ByVal rmargin As Single, ByVal tmargin As Single, ByVal bmargin As Single) As Boolean
-        '检查边距是否都是-1(即默认边距,本函数用于返回边距是否是默认边距),默认值为-1(小于0的值都行)
+        '检查边距是否有一个是-1(即默认边距,边距要四个都给出才使用,本函数用于返回边距是否是默认边距),默认值为-1(小于0的值都行)
         If lmargin <= -1 Or rmargin <= -1 Or tmargin <= -1 Or bmargin <= -1 Then
             Return True
         End If
@@ -1038,8 +1040,8 @@ Partial Public Class WebPrint
         tempstring = myweb.ParaseHTML(tt, tempdgv, tempTreeView, tableheaderrows)
         myform.Close()
         myform.Dispose()
-        If CStr(Me.MainTitle & "") = "" Then
-            Me.MainTitle = tempstring
+        If CStr(Me.MainTitle & "") <> "" Then '表格的标题只用于这个表格
+            tempstring = Me.MainTitle
         End If
         If Me.myusetablestyle = False Then
             If Me.mytablecolumnfont Is Nothing Then
@@ -1135,7 +1137,7 @@ Partial Public Class WebPrint
         End If
 
         myprinttable(tablecount).DGV = tempdgv
-        myprinttable(tablecount).tempztitle = Me.ztitle
+        myprinttable(tablecount).tempztitle = tempstring
         myprinttable(tablecount).tempftitle = Me.ftitle
         myprinttable(tablecount).tempztitlefont = Me.ztitlefont
         myprinttable(tablecount).tempftitlefont = Me.ftitlefont
@@ -1217,6 +1219,10 @@ Partial Public Class WebPrint
     End Sub
 
     Public Function SaveReport(ByVal myfilename As String, Optional ByVal isoverrite As Boolean = False) As Boolean
+        '网页脚本给的文件只保存在用户的文档文件夹中(相对的文件名从它算起)，落在它之外时不保存
+        Dim myfolder As String = IO.Path.GetFullPath(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
+        myfilename = IO.Path.GetFullPath(IO.Path.Combine(myfolder, myfilename))
+        If Not myfilename.StartsWith(myfolder, StringComparison.OrdinalIgnoreCase) Then Return False
         Return WebPreview.myp.SaveReport(myfilename, isoverrite)
     End Function
 

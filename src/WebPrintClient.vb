@@ -5,12 +5,12 @@ Partial Public Class WebPrintClient
         Dim INTERFACESAFE_FOR_UNTRUSTED_CALLER As Integer = &H1
         Dim INTERFACESAFE_FOR_UNTRUSTED_DATA As Integer = &H2
         supportedOptions = INTERFACESAFE_FOR_UNTRUSTED_CALLER Or INTERFACESAFE_FOR_UNTRUSTED_DATA
-        enabledOptions = INTERFACESAFE_FOR_UNTRUSTED_CALLER Or INTERFACESAFE_FOR_UNTRUSTED_DATA
+        enabledOptions = mysafetyoptions
     End Sub
-
+    Private mysafetyoptions As Integer = 0 '宿主(浏览器)设置了的安全选项
 
     Public Sub SetInterfaceSafetyOptions(ByRef riid As Guid, ByVal optionSetMask As Integer, ByVal enabledOptions As Integer) Implements objsafe.IObjectSafety.SetInterfaceSafetyOptions
-
+        mysafetyoptions = (mysafetyoptions And Not optionSetMask) Or (enabledOptions And optionSetMask And 3)
     End Sub
 
     Public Sub Print(ByVal ss As String, ByVal pp As String)
@@ -19,6 +19,7 @@ Partial Public Class WebPrintClient
         frm.pp = pp
         frm.IsOpenReport = False
         frm.ShowDialog()
+        frm.Dispose()
 
     End Sub
 
@@ -28,6 +29,7 @@ Partial Public Class WebPrintClient
         frm.pp = pp
         frm.IsOpenReport = True
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
 

@@ -728,11 +728,12 @@ Public Class WebPrintServer
             If My.Computer.FileSystem.FileExists(imageFilePath) = False Then Exit Sub
             Dim myimage As Image
             ' Image.FromFile throws for a file that is not a readable image, and the Catch absorbs
-            ' that, so nothing is drawn. The loaded Image keeps the file open for as long as it
-            ' lives.
+            ' that, so nothing is drawn. The loaded Image keeps the file open until it is disposed
+            ' once drawn (the document keeps its own copy).
             myimage = Image.FromFile(imageFilePath)
             If Not (myimage Is Nothing) Then
                 DrawImage(myimage)
+                myimage.Dispose()
             End If
         Catch ex As Exception
 
@@ -750,6 +751,7 @@ Public Class WebPrintServer
             myimage = Image.FromFile(imageFilePath)
             If Not (myimage Is Nothing) Then
                 DrawImage(myimage, x, y)
+                myimage.Dispose()
             End If
         Catch ex As Exception
 
@@ -767,6 +769,7 @@ Public Class WebPrintServer
             myimage = Image.FromFile(imageFilePath)
             If Not (myimage Is Nothing) Then
                 DrawImage(myimage, x, y, mywidth, myheight, autoscaled, Halignment, Valignment)
+                myimage.Dispose()
             End If
         Catch ex As Exception
 

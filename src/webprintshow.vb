@@ -393,10 +393,10 @@ Public Class WebPrintShow
                         Else
                             If drawimagew = 0 Then
 
-                                ' With a height but no width, the box runs from WebPreview.myp's
-                                ' current x to its printable width. For example, a printable width
-                                ' of 19 and a Currentx of 4 give 15.
-                                drawimagew = WebPreview.myp.PaperPrintWidth - WebPreview.myp.Currentx
+                                ' With a height but no width, the box runs from myp's current x to
+                                ' its printable width. For example, a printable width of 19 and a
+                                ' Currentx of 4 give 15.
+                                drawimagew = myp.PaperPrintWidth - myp.Currentx
                             End If
                             myp.DrawText(text, drawimagew, drawimageh, mydefaultfont, drawarcPen, cellalign, cellmergeright, cellisnowrap, cellisnoclip, cellisrightleft, cellisVertical, celllineheight, celllinealignment)
                         End If

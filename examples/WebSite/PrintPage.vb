@@ -110,6 +110,11 @@ Public Class PrintPage
                 ' 不带设置窗口直接预览；查询串title可换主标题
                 gvprinter.MainTitle = If(Request.QueryString("title"), gvprinter.MainTitle)
                 gvprinter.Print(grid, False, headertree)
+            Case "gvauto"
+                ' 列由数据自动生成(Columns为空)的GridView
+                Dim autogrid As New GridView With {.DataSource = grid.DataSource}
+                autogrid.DataBind()
+                gvprinter.Print(autogrid, False, headertree)
             Case "gvexport"
                 ' 导出到客户端的文件：查询串file给的，或临时文件夹中的“三月工资表.xls”
                 gvprinter.ExportDGVToExcel(grid, "三月工资表", headertree, If(Request.QueryString("file"), IO.Path.Combine(IO.Path.GetTempPath(), "三月工资表.xls")))

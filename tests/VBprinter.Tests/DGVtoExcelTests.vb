@@ -31,5 +31,11 @@ Public Class DGVtoExcelTests
             "<tr><td colspan=""3"">制表：财务部</td></tr>"},
             rows.Select(Function(r) Text.RegularExpressions.Regex.Replace(r, " style=""[^""]*""", "")))
         Assert.False(VBprinter.DGVtoExcel.DGVToExcel(Nothing, tree))
+        ' A tree whose leaves are not the grid's columns gives the flat export, to the same file with the same texts.
+        tree.Nodes.Add("备注")
+        Dim flat = IO.Path.GetTempFileName()
+        Assert.True(VBprinter.DGVtoExcel.DGVToExcel(g, tree, "工资表", flat, "单位：元", "制表：财务部"))
+        Dim html = IO.File.ReadAllText(flat)
+        Assert.All({"工资表", "单位：元", "<td>姓名</td><td>基本工资</td><td>奖金</td>", "制表：财务部"}, Sub(s) Assert.Contains(s, Text.RegularExpressions.Regex.Replace(html, " style=""[^""]*""", "")))
     End Sub
 End Class

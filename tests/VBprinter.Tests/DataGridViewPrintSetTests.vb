@@ -115,6 +115,24 @@ Public Class DataGridViewPrintSetTests
         Return texts
     End Function
 
+    ' An image column cannot group the rows, also when its header text (which the list shows) is not its name.
+    <Fact>
+    Public Sub RefusesAnImageColumnAsGroupColumn()
+        Dim grid = ModalDriver.PayGrid()
+        grid.Columns.Add(New DataGridViewImageColumn With {.Name = "照片列", .HeaderText = "照片"})
+        Dim selected = 0
+        Dim driver = New ModalDriver().Step(Of DataGridViewPrintSet)(
+            Sub(d)
+                Dim group = Ctl(Of ComboBox)(d, "groupcolumn")
+                group.SelectedItem = "照片"
+                selected = group.SelectedIndex
+                d.Close()
+            End Sub)
+        driver.Run(Sub() Call New DGVprint().Print(grid, True))
+        Assert.Equal({"错误，图像列不能作为分组列"}, driver.Messages)
+        Assert.Equal(-1, selected)
+    End Sub
+
     ' The order the column list shows after 上移 (金额 over 部门), or the order a scheme stores, is the order that prints.
     <Fact>
     Public Sub PrintsTheColumnsInTheOrderOfTheList()

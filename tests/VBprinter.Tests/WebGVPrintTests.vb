@@ -29,6 +29,16 @@ Public Class WebGVPrintTests
         Assert.True(IO.File.Exists(scheme))
     End Sub
 
+    ' A table's caption titles its own print only: the next table the same component prints has its own.
+    <Fact>
+    Public Sub EachTablePrintsItsOwnCaption()
+        Dim wgv As New WebGVPrint
+        For Each caption In {"甲表", "乙表"}
+            Dim p = Printed(Sub() wgv.Print("<table><caption>" & caption & "</caption><tr><th>姓名</th></tr><tr><td>张三</td></tr></table>", False))
+            Assert.Contains(caption, VB2008PrintGridTests.PageTexts(p)(0).Select(Function(t) t.Item1))
+        Next
+    End Sub
+
     ' With the table's own style, a heading over one column that reaches the last header row prints in its own
     ' header cell's back colour (else its row's), a merged heading in the grid's header default (the first header row's).
     <Fact>

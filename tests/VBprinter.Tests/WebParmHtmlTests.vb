@@ -20,6 +20,9 @@ Public Class WebParmHtmlTests
         Assert.Equal({"姓名", "部门", "基本工资", "奖金", "合计"}, grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
         Assert.Equal(3, grid.RowCount)
         Assert.Equal({"职员03", "技术部", "3411", "159", "3570"}, grid.Rows(2).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))
+        ' A row whose first cell holds a table is left out; the rows after it are read all the same.
+        Parse("<table><tr><th>甲</th><th>乙</th></tr><tr><td><table><tr><td>子</td></tr></table></td><td>1</td></tr><tr><td>丙</td><td>2</td></tr></table>", 1)
+        Assert.Equal({"丙", "2"}, grid.Rows(grid.RowCount - 1).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))
     End Sub
 
     ' 编号 covers all three header rows and 基本 the lower two: each heading goes under the one above its column.
@@ -55,6 +58,9 @@ Public Class WebParmHtmlTests
         closer.Stop()
         Assert.Equal({"抱歉，没有找到要打印的数据，如果您的表格确实有数据要打印，则可能是本控件无法解析您的表格"}, shown)
         Assert.Equal(0, grid.ColumnCount)
+        ' Header rows with no data row under them give no data rows.
+        Assert.Equal("", Parse("<table><tr><th rowspan=2>姓名</th><th colspan=2>工资</th></tr><tr><th>基本</th><th>奖金</th></tr></table>", 2))
+        Assert.Equal(0, grid.RowCount)
     End Sub
 
     ' A cell's colours and size come from its style, else its font tag and its row's bgcolor, else the table's style.

@@ -27,8 +27,8 @@ Public Class WebPrintTests
     End Function
 
     ' The job: a script's title, cell, image (by file: URL) and HTML table on a first page and a cell on a landscape
-    ' second page preview on two pages, each part where the script put it, and SaveReport saves that document;
-    ' a Draw before NewDoc is ignored.
+    ' second page preview on two pages, each part where the script put it, and SaveReport saves that document in the
+    ' user's documents folder and nowhere outside it; a Draw before NewDoc is ignored.
     <Fact>
     Public Sub ReplaysTheScriptsDocumentOnItsPages()
         Dim logo = IO.Path.GetTempFileName()
@@ -52,8 +52,10 @@ Public Class WebPrintTests
                                    pages.Add(New Bitmap(VB2008PrintTests.Preview(p)))
                                End Sub)
         IO.File.Delete(logo)
-        Dim report = IO.Path.GetTempFileName()
-        Assert.True(wp.SaveReport(report, True))
+        Dim outside = IO.Path.Combine(IO.Path.GetTempPath(), "webprint.vbr")
+        Assert.False(wp.SaveReport(outside, True) OrElse IO.File.Exists(outside))
+        Dim report = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "webprint.vbr")
+        Assert.True(wp.SaveReport("webprint.vbr", True))
         Assert.Equal(shown.SaveReportAsString(), Convert.ToBase64String(IO.File.ReadAllBytes(report)))
         IO.File.Delete(report)
         Assert.Equal(2, shown.GetPages())
@@ -110,6 +112,32 @@ Public Class WebPrintTests
         wp.NewDoc()
         wp.DrawText("二")
         Assert.Equal(19.0, EndDoc(wp).PaperPrintWidth, 1)
+    End Sub
+
+    ' Each table of a document prints its own caption as its title.
+    <Fact>
+    Public Sub EachTablePrintsItsOwnCaption()
+        Dim wp As New WebPrint
+        wp.NewDoc()
+        For Each caption In {"甲表", "乙表"}
+            wp.PrintTable("<table><caption>" & caption & "</caption><tr><th>姓名</th></tr><tr><td>张三</td></tr></table>")
+        Next
+        Dim texts = VB2008PrintGridTests.PageTexts(EndDoc(wp)).SelectMany(Function(page) page).Select(Function(t) t.Item1).ToList()
+        Assert.Contains("甲表", texts)
+        Assert.Contains("乙表", texts)
+    End Sub
+
+    ' The controls a page scripts report as enabled only the safety options their host has set.
+    <Fact>
+    Public Sub ControlsReportOnlyTheSafetyOptionsTheHostSet()
+        For Each control As objsafe.IObjectSafety In {New WebPrint, New WebPrintClient, New WebGVPrint, New WebGVPrintClient, New ChartGraph}
+            Dim supported, enabled As Integer
+            control.GetInterfaceSafetyOptions(Guid.Empty, supported, enabled)
+            Assert.Equal({3, 0}, {supported, enabled})
+            control.SetInterfaceSafetyOptions(Guid.Empty, 3, 1)
+            control.GetInterfaceSafetyOptions(Guid.Empty, supported, enabled)
+            Assert.Equal(1, enabled)
+        Next
     End Sub
 
     ' A text drawn without a height gets a box its line fits: the preview replays it with LineLimit and draws it.
