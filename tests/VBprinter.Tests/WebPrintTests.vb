@@ -53,6 +53,7 @@ Public Class WebPrintTests
                                End Sub)
         IO.File.Delete(logo)
         Dim outside = IO.Path.Combine(IO.Path.GetTempPath(), "webprint.vbr")
+        IO.File.Delete(outside)
         Assert.False(wp.SaveReport(outside, True) OrElse IO.File.Exists(outside))
         Dim report = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "webprint.vbr")
         Assert.True(wp.SaveReport("webprint.vbr", True))
