@@ -95,8 +95,8 @@ Partial Public Class DataGridViewPrintSet
     End Sub
 
     Private Sub DataGridViewPrintSet_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim i As Integer, j As Integer, s As Boolean
-        s = False
+        Dim i As Integer, j As Integer, hassame As Boolean
+        hassame = False
 
         ' Later columns whose Name repeats an earlier one are renamed from their index, for
         ' example the column at index 3 becomes "第3列名称". The first one keeps its name. Sort and
@@ -108,17 +108,17 @@ Partial Public Class DataGridViewPrintSet
                 End If
             Next
         Next
-        s = False
+        hassame = False
 
         ' Duplicate HeaderText is only reported, not changed. After Exit For, i still points at
         ' the first column whose header is repeated, and the message uses that column.
         For i = 0 To dgvtoprint.ColumnCount - 1
             For j = i + 1 To dgvtoprint.ColumnCount - 1
-                If dgvtoprint.Columns(i).HeaderText = dgvtoprint.Columns(j).HeaderText Then s = True : Exit For
+                If dgvtoprint.Columns(i).HeaderText = dgvtoprint.Columns(j).HeaderText Then hassame = True : Exit For
             Next
-            If s Then Exit For
+            If hassame Then Exit For
         Next
-        If s Then
+        If hassame Then
             MsgBox("DataGridView控件中存在表头字段显示名称HeaderText值为【" & dgvtoprint.Columns(i).HeaderText & "】的有多列，本控件要求列显示名称必须唯一，否则会产生问题，请修改。")
         End If
         SetPrintCS()
@@ -239,7 +239,7 @@ Partial Public Class DataGridViewPrintSet
         headerfont.Font = dgvtoprint.ColumnHeadersDefaultCellStyle.Font.Clone
         headerfont.ForeColor = dgvtoprint.ColumnHeadersDefaultCellStyle.ForeColor
         headerfont.BackColor = dgvtoprint.ColumnHeadersDefaultCellStyle.BackColor
-        ' If no row-number font or colours are stored, they default to the grid's default cell
+        ' If no summary-row font or colours are stored, they default to the grid's default cell
         ' style.
         If myhzfont Is Nothing Then
             myhzfont = New System.Drawing.Font("黑体", dgvtoprint.DefaultCellStyle.Font.Size, FontStyle.Bold)
@@ -345,81 +345,81 @@ Partial Public Class DataGridViewPrintSet
 
     ''' <summary>
     ''' Converts each alignment combo's text back into its alignment field. The three label strings
-    ''' must match those written by SetAlign. Any other text leaves aa at its previous value, so
-    ''' that field copies the combo before it (Near for the first one).
+    ''' must match those written by SetAlign. Any other text leaves myalign at its previous value,
+    ''' so that field copies the combo before it (Near for the first one).
     ''' </summary>
     Private Sub GetAlign()
-        Dim s As String, aa As StringAlignment
+        Dim s As String, myalign As StringAlignment
         s = sumalign.Text
         Select Case s
             Case "居中对齐"
-                aa = StringAlignment.Center
+                myalign = StringAlignment.Center
             Case "左对齐"
-                aa = StringAlignment.Near
+                myalign = StringAlignment.Near
             Case "右对齐"
-                aa = StringAlignment.Far
+                myalign = StringAlignment.Far
         End Select
-        mySumNumberAlign = aa
+        mySumNumberAlign = myalign
         s = tabletopleftalign.Text
         Select Case s
             Case "居中对齐"
-                aa = StringAlignment.Center
+                myalign = StringAlignment.Center
             Case "左对齐"
-                aa = StringAlignment.Near
+                myalign = StringAlignment.Near
             Case "右对齐"
-                aa = StringAlignment.Far
+                myalign = StringAlignment.Far
         End Select
-        myTableTopLeftTitleAlign = aa
+        myTableTopLeftTitleAlign = myalign
         s = tabletopmiddlealign.Text
         Select Case s
             Case "居中对齐"
-                aa = StringAlignment.Center
+                myalign = StringAlignment.Center
             Case "左对齐"
-                aa = StringAlignment.Near
+                myalign = StringAlignment.Near
             Case "右对齐"
-                aa = StringAlignment.Far
+                myalign = StringAlignment.Far
         End Select
-        myTableTopMiddleTitleAlign = aa
+        myTableTopMiddleTitleAlign = myalign
         s = tabletoprightalign.Text
         Select Case s
             Case "居中对齐"
-                aa = StringAlignment.Center
+                myalign = StringAlignment.Center
             Case "左对齐"
-                aa = StringAlignment.Near
+                myalign = StringAlignment.Near
             Case "右对齐"
-                aa = StringAlignment.Far
+                myalign = StringAlignment.Far
         End Select
-        myTableTopRightTitleAlign = aa
+        myTableTopRightTitleAlign = myalign
         s = tablebottomleftalign.Text
         Select Case s
             Case "居中对齐"
-                aa = StringAlignment.Center
+                myalign = StringAlignment.Center
             Case "左对齐"
-                aa = StringAlignment.Near
+                myalign = StringAlignment.Near
             Case "右对齐"
-                aa = StringAlignment.Far
+                myalign = StringAlignment.Far
         End Select
-        myTableBottomLeftTitleAlign = aa
+        myTableBottomLeftTitleAlign = myalign
         s = tablebottommiddlealign.Text
         Select Case s
             Case "居中对齐"
-                aa = StringAlignment.Center
+                myalign = StringAlignment.Center
             Case "左对齐"
-                aa = StringAlignment.Near
+                myalign = StringAlignment.Near
             Case "右对齐"
-                aa = StringAlignment.Far
+                myalign = StringAlignment.Far
         End Select
-        myTableBottomMiddleTitleAlign = aa
+        myTableBottomMiddleTitleAlign = myalign
         s = tablebottomrightalign.Text
         Select Case s
             Case "居中对齐"
-                aa = StringAlignment.Center
+                myalign = StringAlignment.Center
             Case "左对齐"
-                aa = StringAlignment.Near
+                myalign = StringAlignment.Near
             Case "右对齐"
-                aa = StringAlignment.Far
+                myalign = StringAlignment.Far
         End Select
-        myTableBottomRightTitleAlign = aa
+        myTableBottomRightTitleAlign = myalign
 
 
     End Sub

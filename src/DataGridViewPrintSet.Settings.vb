@@ -121,8 +121,7 @@ Partial Public Class DataGridViewPrintSet
 #Region "加载窗体，保存和恢复打印方案"
     Private Sub Button25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button25.Click
         '从磁盘上的文件恢复打印方案
-        Dim myresult As DialogResult = OpenFileDialog1.ShowDialog
-        If myresult = Windows.Forms.DialogResult.OK Then
+        If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
 
             ' The file is checked after the dialog closes, and a missing file ends here before
             ' RestoreFa is called.
@@ -559,9 +558,8 @@ Partial Public Class DataGridViewPrintSet
         ConvFromDisplayToMM = 0
         ' Pixels become millimetres at 25.4 per inch. At 96 DPI, 96 pixels give 96 / 96 * 25.4 =
         ' 25.4 mm.
-        Dim dpiX As Single = PIXELSPERINCHX
         '将英寸变毫米
-        ConvFromDisplayToMM = myw / dpiX * 2.54 * 10
+        ConvFromDisplayToMM = myw / PIXELSPERINCHX * 2.54 * 10
     End Function
 
     ''' <summary>
@@ -571,10 +569,9 @@ Partial Public Class DataGridViewPrintSet
     Private Function ConvFromMMToDisplay(ByVal myw As Single) As Single
         ConvFromMMToDisplay = 0
         Dim myv As Single = myw / 10 / 2.54
-        Dim dpiX As Single = PIXELSPERINCHX
         ' Floor truncates, so a round trip can lose up to one pixel. At 96 DPI, 10 mm is 37.795
         ' pixels and shows as 37.
-        ConvFromMMToDisplay = Math.Floor(myv * dpiX)
+        ConvFromMMToDisplay = Math.Floor(myv * PIXELSPERINCHX)
     End Function
 #End Region
 
