@@ -11,7 +11,7 @@ Partial Public Class WebPrint
     ''这里先声明一系列属性，用于保存属性值(这些属性主要是用于打印时使用)
     Private MYSEPARATOR As String = Chr(0)
     Private LINESeparator As String = Chr(1) & Chr(3)
-    Private num As Integer = 0
+    Private cmdcount As Integer = 0
     Private tablecount As Integer = 0
     Private myisstart As Boolean = False
     Private myPaperLandscape As Boolean = False
@@ -909,10 +909,10 @@ Partial Public Class WebPrint
         sourcepaperkind = mypaperkind
         sourcepapermargin = mypapermargin
         sourcepaperlandscape = myPaperLandscape
-        Me.num = 0
+        Me.cmdcount = 0
         Me.tablecount = 0
-        ReDim myprintstring(Me.num)
-        ReDim myprinttable(Me.num)
+        ReDim myprintstring(Me.cmdcount)
+        ReDim myprinttable(Me.cmdcount)
 
         Me.SaveCS()
         myisstart = True
@@ -1040,7 +1040,7 @@ Partial Public Class WebPrint
         tempstring = myweb.ParaseHTML(tt, tempdgv, tempTreeView, tableheaderrows)
         myform.Close()
         myform.Dispose()
-        If CStr(Me.MainTitle & "") <> "" Then '表格的标题只用于这个表格
+        If Me.MainTitle & "" <> "" Then '表格的标题只用于这个表格
             tempstring = Me.MainTitle
         End If
         If Me.myusetablestyle = False Then
@@ -1250,7 +1250,7 @@ Partial Public Class WebPrint
         myweb = New WebParmHtml(False)
         tempTreeView = Nothing
         tempstring = myweb.ParaseHTML(tt, tempdgv, tempTreeView, tableheaderrows)
-        If CStr(thetitle & "") = "" Then
+        If thetitle & "" = "" Then
         Else
             tempstring = thetitle
         End If
@@ -1260,30 +1260,30 @@ Partial Public Class WebPrint
     End Function
     Private Sub MyWrite(ByVal s1 As String, Optional ByVal s2 As String = "", Optional ByVal s3 As String = "", Optional ByVal s4 As String = "", Optional ByVal s5 As String = "", Optional ByVal s6 As String = "", Optional ByVal s7 As String = "", Optional ByVal s8 As String = "", Optional ByVal s9 As String = "", Optional ByVal s10 As String = "", Optional ByVal s11 As String = "", Optional ByVal s12 As String = "", Optional ByVal s13 As String = "", Optional ByVal s14 As String = "", Optional ByVal s15 As String = "", Optional ByVal s16 As String = "", Optional ByVal s17 As String = "", Optional ByVal s18 As String = "")
         '设置要打印的字符串
-        If num >= myprintstring.Length Then
+        If cmdcount >= myprintstring.Length Then
             '重置要保存所有打印命令的数组的长度(默认是在开始处设置为只有一个元素)
-            ReDim Preserve myprintstring(num)
+            ReDim Preserve myprintstring(cmdcount)
         End If
 
-        myprintstring(num).cs1 = s1
-        myprintstring(num).cs2 = s2
-        myprintstring(num).cs3 = s3
-        myprintstring(num).cs4 = s4
-        myprintstring(num).cs5 = s5
-        myprintstring(num).cs6 = s6
-        myprintstring(num).cs7 = s7
-        myprintstring(num).cs8 = s8
-        myprintstring(num).cs9 = s9
-        myprintstring(num).cs10 = s10
-        myprintstring(num).cs11 = s11
-        myprintstring(num).cs12 = s12
-        myprintstring(num).cs13 = s13
-        myprintstring(num).cs14 = s14
-        myprintstring(num).cs15 = s15
-        myprintstring(num).cs16 = s16
-        myprintstring(num).cs17 = s17
-        myprintstring(num).cs18 = s18
-        num = num + 1
+        myprintstring(cmdcount).cs1 = s1
+        myprintstring(cmdcount).cs2 = s2
+        myprintstring(cmdcount).cs3 = s3
+        myprintstring(cmdcount).cs4 = s4
+        myprintstring(cmdcount).cs5 = s5
+        myprintstring(cmdcount).cs6 = s6
+        myprintstring(cmdcount).cs7 = s7
+        myprintstring(cmdcount).cs8 = s8
+        myprintstring(cmdcount).cs9 = s9
+        myprintstring(cmdcount).cs10 = s10
+        myprintstring(cmdcount).cs11 = s11
+        myprintstring(cmdcount).cs12 = s12
+        myprintstring(cmdcount).cs13 = s13
+        myprintstring(cmdcount).cs14 = s14
+        myprintstring(cmdcount).cs15 = s15
+        myprintstring(cmdcount).cs16 = s16
+        myprintstring(cmdcount).cs17 = s17
+        myprintstring(cmdcount).cs18 = s18
+        cmdcount = cmdcount + 1
     End Sub
     Private Sub SaveCS()
         tempmyPaperLandscape = myPaperLandscape

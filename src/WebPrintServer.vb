@@ -1320,52 +1320,52 @@ Public Class WebPrintServer
         ' not caught here.
         If My.Computer.FileSystem.FileExists(filename) = False Then Return False
         Dim mydata As Byte()
-        Dim eles As String, ssc As String, thestring As String, stringibc As String
+        Dim sep As String, flags As String, thestring As String, reportbase64 As String
         ' OpenReport sends only five Chr(7)-separated flags: print to printer, show printer
         ' dialog, status dialog, API dialog, unsupported-paper message. Window title and
         ' header/footer settings are not sent, so the report file must carry whatever the client
         ' needs for them.
-        eles = Chr(7)
-        ssc = ""
+        sep = Chr(7)
+        flags = ""
         If IsImmediatePrintToPrinter = True Then
-            ssc = "1"
+            flags = "1"
         Else
-            ssc = "0"
+            flags = "0"
         End If
         ' Worked example: with IsImmediatePrintToPrinter True, IsImmediatePrintShowPrinter False,
-        ' status dialog True, API dialog False and paper message False, ssc is "1", Chr(7), "0",
+        ' status dialog True, API dialog False and paper message False, flags is "1", Chr(7), "0",
         ' Chr(7), "1", Chr(7), "0", Chr(7), "0".
         If IsImmediatePrintShowPrinter = True Then
-            ssc = ssc + eles + "1"
+            flags = flags + sep + "1"
         Else
-            ssc = ssc + eles + "0"
+            flags = flags + sep + "0"
         End If
         If myp.IsShowPrintStatusDialog = True Then
-            ssc = ssc + eles + "1"
+            flags = flags + sep + "1"
         Else
-            ssc = ssc + eles + "0"
+            flags = flags + sep + "0"
         End If
         If myp.IsUseAPIprintDialog = True Then
-            ssc = ssc + eles + "1"
+            flags = flags + sep + "1"
         Else
-            ssc = ssc + eles + "0"
+            flags = flags + sep + "0"
         End If
         If myp.IsShowMessageIfPrinterNotSupportPaper = True Then
-            ssc = ssc + eles + "1"
+            flags = flags + sep + "1"
         Else
-            ssc = ssc + eles + "0"
+            flags = flags + sep + "0"
         End If
 
         ' The file is read whole into memory. Base64 then turns every 3 bytes into 4 characters,
         ' so a 30,000-byte report becomes a 40,000-character literal in the page.
         mydata = My.Computer.FileSystem.ReadAllBytes(filename)
-        stringibc = Convert.ToBase64String(mydata)
+        reportbase64 = Convert.ToBase64String(mydata)
         thestring = "<script language=vbscript>" + vbCrLf
         thestring = thestring + "set p = CreateObject(""Vbprinter.WebPrintClient"")" + vbCrLf
         ' Base64 output uses only letters, digits, '+', '/' and '=', so the report needs no quote
         ' doubling inside the VBScript literal. The flag string holds only digits and Chr(7).
-        thestring = thestring + "p.OpenReport """ + (stringibc) + ""","""
-        thestring = thestring + ssc
+        thestring = thestring + "p.OpenReport """ + (reportbase64) + ""","""
+        thestring = thestring + flags
         thestring = thestring + """"
         thestring = thestring + vbCrLf
         thestring = thestring + "</script>"
@@ -1394,52 +1394,52 @@ Public Class WebPrintServer
         ' Chr(7) separates the fields, so no text field (title, header or footer text, document
         ' name) may contain Chr(7). One that does would split into an extra field and shift every
         ' field after it.
-        Dim e As String = Chr(7)
-        Dim ibc As String
-        ibc = ""
+        Dim sep As String = Chr(7)
+        Dim settings As String
+        settings = ""
         ' The client splits this argument on Chr(7) into 19 fields, in this order: window title,
         ' print-to-printer flag, show-printer flag, header-line flag, footer-line flag, header
         ' font, header left, header middle, header right, footer font, footer left, footer middle,
         ' footer right, header colour, footer colour, document name, status-dialog flag,
         ' API-dialog flag, unsupported-paper flag. Adding, removing or reordering a field shifts
         ' every later field on the client, so both sides must change together.
-        ibc = mywindowTitle
-        ibc = ibc + e + IIf(IsImmediatePrintToPrinter = True, "1", "0")
-        ibc = ibc + e + IIf(IsImmediatePrintShowPrinter = True, "1", "0")
-        ibc = ibc + e + IIf(IsDrawPageHeaderLine = True, "1", "0")
-        ibc = ibc + e + IIf(IsDrawPageFooterLine = True, "1", "0")
-        ibc = ibc + e + ConvertFontToString(PageHeaderFont)
+        settings = mywindowTitle
+        settings = settings + sep + IIf(IsImmediatePrintToPrinter = True, "1", "0")
+        settings = settings + sep + IIf(IsImmediatePrintShowPrinter = True, "1", "0")
+        settings = settings + sep + IIf(IsDrawPageHeaderLine = True, "1", "0")
+        settings = settings + sep + IIf(IsDrawPageFooterLine = True, "1", "0")
+        settings = settings + sep + ConvertFontToString(PageHeaderFont)
         ' A header or footer part that was never set is Nothing, and VB string concatenation
         ' treats Nothing as an empty string. Each unset part therefore still takes its place as an
         ' empty field, and the field count stays at 19.
-        ibc = ibc + e + PageHeaderLeft
-        ibc = ibc + e + PageHeaderMiddle
-        ibc = ibc + e + PageHeaderRight
-        ibc = ibc + e + ConvertFontToString(PageFooterFont)
-        ibc = ibc + e + PageFooterLeft
-        ibc = ibc + e + PageFooterMiddle
-        ibc = ibc + e + PageFooterRight
-        ibc = ibc + e + ConvertColorToString(PageHeaderColor)
-        ibc = ibc + e + ConvertColorToString(PageFooterColor)
-        ibc = ibc + e + myp.DocumentName
+        settings = settings + sep + PageHeaderLeft
+        settings = settings + sep + PageHeaderMiddle
+        settings = settings + sep + PageHeaderRight
+        settings = settings + sep + ConvertFontToString(PageFooterFont)
+        settings = settings + sep + PageFooterLeft
+        settings = settings + sep + PageFooterMiddle
+        settings = settings + sep + PageFooterRight
+        settings = settings + sep + ConvertColorToString(PageHeaderColor)
+        settings = settings + sep + ConvertColorToString(PageFooterColor)
+        settings = settings + sep + myp.DocumentName
         If myp.IsShowPrintStatusDialog = True Then
-            ibc = ibc + e + "1"
+            settings = settings + sep + "1"
         Else
-            ibc = ibc + e + "0"
+            settings = settings + sep + "0"
         End If
         If myp.IsUseAPIprintDialog = True Then
-            ibc = ibc + e + "1"
+            settings = settings + sep + "1"
         Else
-            ibc = ibc + e + "0"
+            settings = settings + sep + "0"
         End If
         If myp.IsShowMessageIfPrinterNotSupportPaper = True Then
-            ibc = ibc + e + "1"
+            settings = settings + sep + "1"
         Else
-            ibc = ibc + e + "0"
+            settings = settings + sep + "0"
         End If
         ' Quotes are doubled so the whole settings string stays one VBScript string literal. For
         ' example, a title of 报表"A" is sent as 报表""A"" and arrives on the client as 报表"A".
-        ibc = Replace(ibc, """", """""")
+        settings = Replace(settings, """", """""")
         thestring = "<script language=vbscript>" + vbCrLf
         ' The client needs the ProgID Vbprinter.WebPrintClient registered on the browsing machine,
         ' and a browser that runs VBScript with CreateObject. Otherwise the script fails on the
@@ -1448,7 +1448,7 @@ Public Class WebPrintServer
         ' The saved report text becomes the first string argument of p.Print, and the settings
         ' string built above becomes the second.
         thestring = thestring + "p.Print """ + (mydata) + ""","""
-        thestring = thestring + ibc
+        thestring = thestring + settings
         thestring = thestring + """"
         thestring = thestring + vbCrLf
         thestring = thestring + "</script>"

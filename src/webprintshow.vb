@@ -31,7 +31,7 @@ Public Class WebPrintShow
         Dim tmpsize As Printing.PaperSize
         ' PaperKind.Custom is 0, so a custom or unset kind is looked up by mypapername instead of
         ' by kind.
-        If thepaperkind > 0 Then
+        If thepaperkind > Printing.PaperKind.Custom Then
             tmpsize = definepaper.GetPrintForm(myp.GetCurrentPrinterName, thepaperkind)
         Else
             tmpsize = definepaper.GetPrintForm(myp.GetCurrentPrinterName, mypapername)
@@ -76,18 +76,18 @@ Public Class WebPrintShow
     Private Sub myp_PrintDocument() Handles myp.PrintDocument
         Dim i As Integer
         Dim newpagemargin As New Drawing.Printing.Margins(0, 0, 0, 0)
-        Dim newpageItem As Integer
+        Dim newpagekind As Integer
         Dim newpageIsPaperLandscape As Boolean
-        Dim drawarcPen As Drawing.Color
+        Dim drawcolor As Drawing.Color
         Dim mydefaultfont As Font
         Dim cellalign As Integer
-        Dim cellmergeright As Integer
+        Dim cellvalign As Integer
 
-        Dim cellisnowrap, cellisnoclip, cellisrightleft, cellisVertical As Boolean
-        Dim celllineheight As Single
-        Dim celllinealignment As Integer
-        Dim newrowsingle As Single
-        Dim newrowdouble As Single
+        Dim cellismulline, cellisnoclip, cellisrightleft, cellisVertical As Boolean
+        Dim cellminfontsize As Single
+        Dim celltextoutstyle As Integer
+        Dim imagewidth As Single
+        Dim imageheight As Single
         Dim drawimagew, drawimageh As Single
 
 
@@ -107,11 +107,11 @@ Public Class WebPrintShow
                         Catch ex As Exception
 
                         End Try
-                        newpageItem = .cs2
+                        newpagekind = .cs2
                         ' Only the exact string "1" means landscape; any other value gives
                         ' portrait.
                         newpageIsPaperLandscape = IIf(.cs3 = "1", True, False)
-                        myp.NewPage(CType(newpageItem, Printing.PaperKind), newpagemargin, newpageIsPaperLandscape)
+                        myp.NewPage(CType(newpagekind, Printing.PaperKind), newpagemargin, newpageIsPaperLandscape)
                     Case "newpage2"
                         myp.NewPage()
                     Case "newpage3"
@@ -120,7 +120,7 @@ Public Class WebPrintShow
                         Catch ex As Exception
 
                         End Try
-                        newpageItem = .cs2
+                        newpagekind = .cs2
                         newpageIsPaperLandscape = IIf(.cs3 = "1", True, False)
                         ' cs2 and cs3 are still converted here even though only the margins are
                         ' passed, so cs2 must still be a whole number.
@@ -131,7 +131,7 @@ Public Class WebPrintShow
                         Catch ex As Exception
 
                         End Try
-                        newpageItem = .cs2
+                        newpagekind = .cs2
                         newpageIsPaperLandscape = IIf(.cs3 = "1", True, False)
                         myp.NewPage(newpageIsPaperLandscape)
                     Case "newpage5"
@@ -140,7 +140,7 @@ Public Class WebPrintShow
                         Catch ex As Exception
 
                         End Try
-                        newpageItem = .cs2
+                        newpagekind = .cs2
                         newpageIsPaperLandscape = IIf(.cs3 = "1", True, False)
                         myp.NewPage(newpagemargin, newpageIsPaperLandscape)
                     Case "newpage6"
@@ -149,11 +149,11 @@ Public Class WebPrintShow
                         Catch ex As Exception
 
                         End Try
-                        newpageItem = .cs2
+                        newpagekind = .cs2
                         newpageIsPaperLandscape = IIf(.cs3 = "1", True, False)
                         ' Each Dim tmppap is scoped to its own Case block, so the repeated
                         ' declarations do not clash.
-                        Dim tmppap As Printing.PaperKind = newpageItem
+                        Dim tmppap As Printing.PaperKind = newpagekind
                         myp.NewPage(tmppap)
                     Case "newpage7"
                         Try
@@ -161,9 +161,9 @@ Public Class WebPrintShow
                         Catch ex As Exception
 
                         End Try
-                        newpageItem = .cs2
+                        newpagekind = .cs2
                         newpageIsPaperLandscape = IIf(.cs3 = "1", True, False)
-                        Dim tmppap As Printing.PaperKind = newpageItem
+                        Dim tmppap As Printing.PaperKind = newpagekind
                         myp.NewPage(tmppap, newpagemargin)
                     Case "newpage8"
                         Try
@@ -171,9 +171,9 @@ Public Class WebPrintShow
                         Catch ex As Exception
 
                         End Try
-                        newpageItem = .cs2
+                        newpagekind = .cs2
                         newpageIsPaperLandscape = IIf(.cs3 = "1", True, False)
-                        Dim tmppap As Printing.PaperKind = newpageItem
+                        Dim tmppap As Printing.PaperKind = newpagekind
                         myp.NewPage(tmppap, newpageIsPaperLandscape)
                     Case "newpage9"
                         Try
@@ -181,36 +181,36 @@ Public Class WebPrintShow
                         Catch ex As Exception
 
                         End Try
-                        newpageItem = .cs2
+                        newpagekind = .cs2
                         newpageIsPaperLandscape = IIf(.cs3 = "1", True, False)
-                        Dim tmppap As Printing.PaperKind = newpageItem
+                        Dim tmppap As Printing.PaperKind = newpagekind
                         myp.NewPage(tmppap, newpagemargin, newpageIsPaperLandscape)
                     Case "arc"
-                        drawarcPen = ConvertStringToColor(.cs6)
-                        myp.DrawArc(.cs2, .cs3, .cs4, .cs5, drawarcPen, .cs7, .cs8, .cs9)
+                        drawcolor = ConvertStringToColor(.cs6)
+                        myp.DrawArc(.cs2, .cs3, .cs4, .cs5, drawcolor, .cs7, .cs8, .cs9)
                     Case "cell"
-                        drawarcPen = ConvertStringToColor(.cs6)
+                        drawcolor = ConvertStringToColor(.cs6)
                         mydefaultfont = ConvertStringToFont(.cs5)
                         ' A position of -1 keeps the current x or y; any other value moves the
                         ' cursor there before drawing.
                         If CSng(.cs17) <> -1 Then myp.Currentx = .cs17
                         If CSng(.cs18) <> -1 Then myp.Currenty = .cs18
-                        Dim text As String = .cs7
-                        Dim celllinecellwidth, celllineheigh As Single
-                        celllineheigh = .cs3
-                        celllinecellwidth = .cs4
+                        Dim cellborder As String = .cs7
+                        Dim cellheight, cellwidth As Single
+                        cellwidth = .cs3
+                        cellheight = .cs4
                         ' A zero or negative cs3 becomes the full printable paper width before it
                         ' is passed to DrawCell.
-                        If celllineheigh <= 0 Then
-                            celllineheigh = myp.PaperPrintWidth
+                        If cellwidth <= 0 Then
+                            cellwidth = myp.PaperPrintWidth
                         End If
 
                         cellalign = .cs9
-                        cellmergeright = .cs10
+                        cellvalign = .cs10
                         If .cs11 = "1" Then
-                            cellisnowrap = True
+                            cellismulline = True
                         Else
-                            cellisnowrap = False
+                            cellismulline = False
                         End If
                         If .cs12 = "1" Then
                             cellisnoclip = True
@@ -227,18 +227,18 @@ Public Class WebPrintShow
                         Else
                             cellisVertical = False
                         End If
-                        celllineheight = .cs15
-                        celllinealignment = .cs16
+                        cellminfontsize = .cs15
+                        celltextoutstyle = .cs16
                         Dim tmpstringformat As New StringFormat(StringFormat.GenericTypographic)
                         Dim tmpFormat As StringFormatFlags = tmpstringformat.FormatFlags Or StringFormatFlags.LineLimit
                         ' cs10 and cs9 are StringAlignment numbers (0 Near, 1 Center, 2 Far); cs10
                         ' sets the vertical placement and cs9 the horizontal one.
-                        tmpstringformat.LineAlignment = cellmergeright
+                        tmpstringformat.LineAlignment = cellvalign
                         tmpstringformat.Alignment = cellalign
                         ' A cs11 of "1" clears NoWrap so the text wraps; any other value sets
                         ' NoWrap and keeps the text on one line. The text command treats cs9 the
                         ' same way.
-                        If cellisnowrap = False Then
+                        If cellismulline = False Then
                             tmpFormat = tmpFormat Or StringFormatFlags.NoWrap
                         Else
                             tmpFormat = tmpFormat And (Not StringFormatFlags.NoWrap)
@@ -261,33 +261,33 @@ Public Class WebPrintShow
                         tmpstringformat.FormatFlags = tmpFormat
                         ' A cs4 of zero selects the overload that takes the StringFormat built
                         ' above. Any other value selects the one that takes the raw flags and the
-                        ' cs15 line height.
-                        If celllinecellwidth = 0 Then
-                            myp.DrawCell(.cs2, celllineheigh, mydefaultfont, drawarcPen, tmpstringformat, text, drawarcPen, celllinealignment)
+                        ' cs15 minimum font size.
+                        If cellheight = 0 Then
+                            myp.DrawCell(.cs2, cellwidth, mydefaultfont, drawcolor, tmpstringformat, cellborder, drawcolor, celltextoutstyle)
                         Else
-                            myp.DrawCell(.cs2, celllineheigh, celllinecellwidth, mydefaultfont, drawarcPen, text, drawarcPen, cellalign, cellmergeright, cellisnowrap, cellisnoclip, cellisrightleft, cellisVertical, celllineheight, celllinealignment)
+                            myp.DrawCell(.cs2, cellwidth, cellheight, mydefaultfont, drawcolor, cellborder, drawcolor, cellalign, cellvalign, cellismulline, cellisnoclip, cellisrightleft, cellisVertical, cellminfontsize, celltextoutstyle)
                         End If
                         ' Advancing by the height of the text just drawn puts the next command
                         ' below this cell.
                         myp.NewRow(myp.LastDrawTextHeight)
                     Case "mulcell"
-                        drawarcPen = ConvertStringToColor(.cs9)
+                        drawcolor = ConvertStringToColor(.cs9)
                         mydefaultfont = ConvertStringToFont(.cs8)
                         If CSng(.cs14) <> -1 Then myp.Currentx = .cs14
                         If CSng(.cs15) <> -1 Then myp.Currenty = .cs15
                         ' cs4 and cs5 are flags that are True only for "1", and cs3 must convert
                         ' to a Long.
-                        myp.DrawMultiCell(.cs2, CLng(.cs3), IIf(.cs4 = "1", True, False), IIf(.cs5 = "1", True, False), .cs6, .cs7, mydefaultfont, drawarcPen, .cs10, drawarcPen, .cs12, .cs13)
+                        myp.DrawMultiCell(.cs2, CLng(.cs3), IIf(.cs4 = "1", True, False), IIf(.cs5 = "1", True, False), .cs6, .cs7, mydefaultfont, drawcolor, .cs10, drawcolor, .cs12, .cs13)
 
                     Case "rect"
-                        drawarcPen = ConvertStringToColor(.cs6)
-                        myp.DrawFillRect(.cs2, .cs3, .cs4, .cs5, drawarcPen)
+                        drawcolor = ConvertStringToColor(.cs6)
+                        myp.DrawFillRect(.cs2, .cs3, .cs4, .cs5, drawcolor)
                     Case "line"
-                        drawarcPen = ConvertStringToColor(.cs6)
-                        myp.DrawLine(.cs2, .cs3, .cs4, .cs5, drawarcPen, .cs7)
+                        drawcolor = ConvertStringToColor(.cs6)
+                        myp.DrawLine(.cs2, .cs3, .cs4, .cs5, drawcolor, .cs7)
                     Case "r"
-                        drawarcPen = ConvertStringToColor(.cs6)
-                        myp.DrawRect(.cs2, .cs3, .cs4, .cs5, drawarcPen, .cs7)
+                        drawcolor = ConvertStringToColor(.cs6)
+                        myp.DrawRect(.cs2, .cs3, .cs4, .cs5, drawcolor, .cs7)
                     Case "newrow"
                         myp.NewRow(.cs2)
                     Case "drawimage"
@@ -301,21 +301,21 @@ Public Class WebPrintShow
                             ' that axis.
                             If drawimagew = -1 Then drawimagew = myp.Currentx
                             If drawimageh = -1 Then drawimageh = myp.Currenty
-                            newrowsingle = .cs5
-                            newrowdouble = .cs6
+                            imagewidth = .cs5
+                            imageheight = .cs6
                             ' A zero or negative size falls back to the image's pixel size
                             ' converted by ConvFromDisplay, with True for the width and False for
                             ' the height.
-                            If newrowsingle <= 0 Then
-                                newrowsingle = (myp.ConvFromDisplay(tmpimage.Width, True))
+                            If imagewidth <= 0 Then
+                                imagewidth = (myp.ConvFromDisplay(tmpimage.Width, True))
                             End If
-                            If newrowdouble <= 0 Then
-                                newrowdouble = (myp.ConvFromDisplay(tmpimage.Height, False))
+                            If imageheight <= 0 Then
+                                imageheight = (myp.ConvFromDisplay(tmpimage.Height, False))
                             End If
                             ' An exception from DrawImage is dropped, so the remaining commands
                             ' still print.
                             Try
-                                myp.DrawImage(tmpimage, drawimagew, drawimageh, newrowsingle, newrowdouble, IIf(.cs7 = "1", True, False), .cs8, .cs9)
+                                myp.DrawImage(tmpimage, drawimagew, drawimageh, imagewidth, imageheight, IIf(.cs7 = "1", True, False), .cs8, .cs9)
                             Catch ex As Exception
 
                             End Try
@@ -328,14 +328,14 @@ Public Class WebPrintShow
                         Dim text As String = .cs2
                         drawimagew = .cs3
                         drawimageh = .cs4
-                        drawarcPen = ConvertStringToColor(.cs6)
+                        drawcolor = ConvertStringToColor(.cs6)
                         mydefaultfont = ConvertStringToFont(.cs5)
                         cellalign = .cs7
-                        cellmergeright = .cs8
+                        cellvalign = .cs8
                         If .cs9 = "1" Then
-                            cellisnowrap = True
+                            cellismulline = True
                         Else
-                            cellisnowrap = False
+                            cellismulline = False
                         End If
                         If .cs10 = "1" Then
                             cellisnoclip = True
@@ -352,13 +352,13 @@ Public Class WebPrintShow
                         Else
                             cellisVertical = False
                         End If
-                        celllineheight = .cs13
-                        celllinealignment = .cs14
+                        cellminfontsize = .cs13
+                        celltextoutstyle = .cs14
                         Dim tmpstringformat As New StringFormat(StringFormat.GenericTypographic)
                         Dim tmpFormat As StringFormatFlags = tmpstringformat.FormatFlags Or StringFormatFlags.LineLimit
-                        tmpstringformat.LineAlignment = cellmergeright
+                        tmpstringformat.LineAlignment = cellvalign
                         tmpstringformat.Alignment = cellalign
-                        If cellisnowrap = False Then
+                        If cellismulline = False Then
                             tmpFormat = tmpFormat Or StringFormatFlags.NoWrap
                         Else
                             tmpFormat = tmpFormat And (Not StringFormatFlags.NoWrap)
@@ -386,9 +386,9 @@ Public Class WebPrintShow
                         If drawimageh < 0 Then drawimageh = 0
                         If drawimageh = 0 Then
                             If drawimagew = 0 Then
-                                myp.DrawText(text, mydefaultfont, drawarcPen, tmpstringformat, celllinealignment)
+                                myp.DrawText(text, mydefaultfont, drawcolor, tmpstringformat, celltextoutstyle)
                             Else
-                                myp.DrawText(text, drawimagew, mydefaultfont, drawarcPen, tmpstringformat, celllinealignment)
+                                myp.DrawText(text, drawimagew, mydefaultfont, drawcolor, tmpstringformat, celltextoutstyle)
                             End If
                         Else
                             If drawimagew = 0 Then
@@ -398,7 +398,7 @@ Public Class WebPrintShow
                                 ' Currentx of 4 give 15.
                                 drawimagew = myp.PaperPrintWidth - myp.Currentx
                             End If
-                            myp.DrawText(text, drawimagew, drawimageh, mydefaultfont, drawarcPen, cellalign, cellmergeright, cellisnowrap, cellisnoclip, cellisrightleft, cellisVertical, celllineheight, celllinealignment)
+                            myp.DrawText(text, drawimagew, drawimageh, mydefaultfont, drawcolor, cellalign, cellvalign, cellismulline, cellisnoclip, cellisrightleft, cellisVertical, cellminfontsize, celltextoutstyle)
                         End If
                         myp.NewRow(myp.LastDrawTextHeight)
                     Case "table"
@@ -441,7 +441,7 @@ Public Class WebPrintShow
                         Dim myreppagetitle As Boolean = myprinttable(dgvid).tempmyreppagetitle
                         Dim myprintbackcolor As Boolean = myprinttable(dgvid).tempmyprintbackcolor
                         Dim mytitletextstyle As Integer = myprinttable(dgvid).tempmytitletextstyle
-                        Dim mystyle As Integer = myprinttable(dgvid).tempmysubtitlestyle
+                        Dim mysubtitlestyle As Integer = myprinttable(dgvid).tempmysubtitlestyle
                         Dim myfixedcols As Integer = myprinttable(dgvid).tempmyfixedcols
                         Dim myisaddrowid As Boolean = myprinttable(dgvid).tempmyisaddrowid
                         Dim mycolumns As Integer = myprinttable(dgvid).tempmycolumns
@@ -486,7 +486,7 @@ Public Class WebPrintShow
                         Else
                             ' The sort direction is passed as a Boolean that is True only for
                             ' Ascending. The seven alignments at the end are fixed.
-                            Call myp.StartDo(mydgv, mysortcolumn, mysortorder = ListSortDirection.Ascending, mygroupname, mysumcolumns, mysumisgroupnewrowid, mysumgroupnewpage, mysumfont, mysumforecolor, mysumbackcolor, True, myprinttype, ztitle, ztitlefont, ftitle, ftitlefont, bgalignment, myborder, myzoomtopaperwidth, myautoresizerowheight, mytopfont, myleft, mymiddle, myright, mybottomfont, myleft2, mymiddle2, myright2, myminfontsize, myreppagetitle, myprintbackcolor, mytitletextstyle, mystyle, myfixedcols, myisaddrowid,
+                            Call myp.StartDo(mydgv, mysortcolumn, mysortorder = ListSortDirection.Ascending, mygroupname, mysumcolumns, mysumisgroupnewrowid, mysumgroupnewpage, mysumfont, mysumforecolor, mysumbackcolor, True, myprinttype, ztitle, ztitlefont, ftitle, ftitlefont, bgalignment, myborder, myzoomtopaperwidth, myautoresizerowheight, mytopfont, myleft, mymiddle, myright, mybottomfont, myleft2, mymiddle2, myright2, myminfontsize, myreppagetitle, myprintbackcolor, mytitletextstyle, mysubtitlestyle, myfixedcols, myisaddrowid,
                              mycolumns, mycolumnspace, mylastpagemode, mylinespace, myprintzero, mytreecolumn, StringAlignment.Near, StringAlignment.Center, StringAlignment.Far, StringAlignment.Near, StringAlignment.Center, StringAlignment.Far, StringAlignment.Center)
                         End If
 
