@@ -746,7 +746,7 @@ Public Class WebGVPrint
         End Set
     End Property
 
-    Private myprinttype As Integer = 1
+    Private myprinttype As Integer = mytype.GeneralPrint
     <Description("DataGridView表格的打印格式,GeneralPrint表示普通表格,MulColsPrint表示多栏打印,MulPagesPrint跨页打印,GZTPrint表示工资条样式打印")> _
     Public Property PrintType() As mytype
         Get

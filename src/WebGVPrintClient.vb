@@ -198,14 +198,14 @@ Public Class WebGVPrintClient
         vbp.ShapeDepth = CType(strs(53), Integer)
         vbp.TitleTextStyle = CType(strs(54), Integer)
         vbp.SubTitleStyle = CType(strs(55), Integer)
-        Dim sBack64bit As String = ""
+        Dim schemefilename As String = ""
         If strs(56) <> "" Then
-            sBack64bit = My.Computer.FileSystem.GetTempFileName()
-            If My.Computer.FileSystem.FileExists(sBack64bit) = True Then My.Computer.FileSystem.DeleteFile(sBack64bit)
-            Dim imageBytes As Byte() = Convert.FromBase64String(strs(56))
-            My.Computer.FileSystem.WriteAllBytes(sBack64bit, imageBytes, False)
+            schemefilename = My.Computer.FileSystem.GetTempFileName()
+            If My.Computer.FileSystem.FileExists(schemefilename) = True Then My.Computer.FileSystem.DeleteFile(schemefilename)
+            Dim schemebytes As Byte() = Convert.FromBase64String(strs(56))
+            My.Computer.FileSystem.WriteAllBytes(schemefilename, schemebytes, False)
         Else
-            sBack64bit = ""
+            schemefilename = ""
         End If
 
         If strs(57) = "1" Then
@@ -315,8 +315,8 @@ Public Class WebGVPrintClient
         Else
             vbp.IsDrawPageHeaderLine = False
         End If
-        vbp.Print(dgv, IIf(strs(85) = "1", True, False), sBack64bit, tree)
-        If My.Computer.FileSystem.FileExists(sBack64bit) = True Then My.Computer.FileSystem.DeleteFile(sBack64bit)
+        vbp.Print(dgv, IIf(strs(85) = "1", True, False), schemefilename, tree)
+        If My.Computer.FileSystem.FileExists(schemefilename) = True Then My.Computer.FileSystem.DeleteFile(schemefilename)
         Return True
     End Function
 

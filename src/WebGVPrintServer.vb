@@ -122,7 +122,7 @@ Public Class WebGVPrintServer
             If s Is Nothing Then
                 Return [String].Empty
             Else
-                Return CStr(s)
+                Return s
             End If
         End Get
         Set(ByVal value As String)

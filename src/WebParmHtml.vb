@@ -24,13 +24,12 @@ Public Class WebParmHtml
         ' Zero or a negative count is treated as one header row.
         If headerlevels <= 0 Then headerlevels = 1
 
-        Dim r1 As HtmlElementCollection, i, k, mycolumcount As Integer, doc As HtmlDocument, mye, mycell, mytr As HtmlElement, myvalues(,,) As String, myelements As HtmlElementCollection, columncount As Integer, mytitle As String = ""
+        Dim r1 As HtmlElementCollection, i, k, myrowcount As Integer, doc As HtmlDocument, mye, mycell, mytr As HtmlElement, myvalues(,,) As String, myelements As HtmlElementCollection, columncount As Integer, mytitle As String = ""
         Dim mywb As WebBrowser, myrowspanstr, mycolspanstr As String, myrowspan, mycolspan As Integer, myattr, myvalue As String
         Dim ttsource(,) As TreeNode
         '转换为值，解析数据
-        Dim mytablehtml As String = tablehtmltext
         mywb = New WebBrowser
-        mywb.DocumentText = mytablehtml
+        mywb.DocumentText = tablehtmltext
         Thread.Sleep(100)
         ' DocumentText loads asynchronously, so messages are pumped with DoEvents until the
         ' browser reports Complete. Other UI events can run during this wait.
@@ -54,8 +53,8 @@ Public Class WebParmHtml
             mytitle = r1(0).InnerText
         End If
         mye = doc.GetElementById("myid")
-        Dim myhasVzbstag As Boolean
-        myhasVzbstag = mye.GetElementsByTagName("thead").Count > 0 Or mye.GetElementsByTagName("tfoot").Count > 0
+        Dim myhastheadtfoot As Boolean
+        myhastheadtfoot = mye.GetElementsByTagName("thead").Count > 0 Or mye.GetElementsByTagName("tfoot").Count > 0
         GetTableDefaultStyle(mye)
 
         mytr = Nothing
@@ -71,7 +70,7 @@ Public Class WebParmHtml
             Return mytitle
         End If
         '2011-03-02 出现行溢出的bug
-        mycolumcount = 0
+        myrowcount = 0
         i = 0
         ' With several header rows, the grid columns come from the cells of the first row after
         ' the headers, because header rows may use colspan and have fewer cells. That row is read
@@ -134,7 +133,7 @@ Public Class WebParmHtml
                             '是子表格跳过
                             myelements = mycell.GetElementsByTagName("TABLE")
                             If myelements.Count > 0 Then Continue For
-                            ' mycolumcount is the index of the grid row being filled. A grid row
+                            ' myrowcount is the index of the grid row being filled. A grid row
                             ' is added only when a row's first cell is read, and a first cell
                             ' holding a nested TABLE leaves the row out, so the next row fills
                             ' the same grid row.
@@ -142,7 +141,7 @@ Public Class WebParmHtml
                         End If
                         ' A row with more cells than grid columns throws here, and the inner Catch
                         ' drops that row's remaining cells.
-                        d1.Rows(mycolumcount).Cells(k).Value = myvalue
+                        d1.Rows(myrowcount).Cells(k).Value = myvalue
                         Try
                             myattr = mye.GetAttribute("align")
                             Select Case myattr.ToLower
@@ -150,9 +149,9 @@ Public Class WebParmHtml
                                     ' Row-level align goes to the row's default style. A cell's
                                     ' own align below overrides it, because a cell Style takes
                                     ' precedence over the row DefaultCellStyle.
-                                    d1.Rows(mycolumcount).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+                                    d1.Rows(myrowcount).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                                 Case "center"
-                                    d1.Rows(mycolumcount).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+                                    d1.Rows(myrowcount).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
                                 Case Else
                             End Select
                         Catch ex As Exception
@@ -161,14 +160,14 @@ Public Class WebParmHtml
                             myattr = mycell.GetAttribute("align")
                             Select Case myattr.ToLower
                                 Case "right"
-                                    d1.Rows(mycolumcount).Cells(k).Style.Alignment = DataGridViewContentAlignment.MiddleRight
+                                    d1.Rows(myrowcount).Cells(k).Style.Alignment = DataGridViewContentAlignment.MiddleRight
                                 Case "center"
-                                    d1.Rows(mycolumcount).Cells(k).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                                    d1.Rows(myrowcount).Cells(k).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
                                 Case Else
                             End Select
                         Catch ex As Exception
                         End Try
-                        SetStyle(mycell, d1.Rows(mycolumcount).Cells(k).Style)
+                        SetStyle(mycell, d1.Rows(myrowcount).Cells(k).Style)
                         k = k + 1
                         mycell = mycell.NextSibling
                     Loop
@@ -176,9 +175,9 @@ Public Class WebParmHtml
                 End Try
                 ' This runs after the cells are styled, and their values still win because a cell
                 ' Style takes precedence over the row default.
-                SetStyle(mye, d1.Rows(mycolumcount).DefaultCellStyle)
+                SetStyle(mye, d1.Rows(myrowcount).DefaultCellStyle)
 
-                mycolumcount = mycolumcount + 1
+                myrowcount = myrowcount + 1
 
             Next
         Catch ex As Exception
@@ -218,20 +217,20 @@ Public Class WebParmHtml
                             ' the same tree node. The column counter then steps through each
                             ' column the heading above covers, and each next column covered so,
                             ' before this cell is placed, and after the row's last cell.
-                            ' mycolumcount only holds that rowspan here. Example: a rowspan 2
+                            ' myrowcount only holds that rowspan here. Example: a rowspan 2
                             ' cell at column 0 of level 0 puts a placeholder with rowspan 1 in
                             ' column 0 of level 1, and the first cell of level 1 lands in column 1.
-                            mycolumcount = myvalues(i - 1, columncount, 2)
-                            Do While mycolumcount > 1
+                            myrowcount = myvalues(i - 1, columncount, 2)
+                            Do While myrowcount > 1
 
                                 myvalues(i, columncount, 0) = "NOOK游平NO"
                                 myvalues(i, columncount, 1) = myvalues(i - 1, columncount, 1)
-                                myvalues(i, columncount, 2) = mycolumcount - 1
+                                myvalues(i, columncount, 2) = myrowcount - 1
                                 ttsource(i, columncount) = ttsource(i - 1, columncount)
 
                                 columncount = columncount + 1
                                 If columncount = d1.ColumnCount Then Exit Do
-                                mycolumcount = myvalues(i - 1, columncount, 2)
+                                myrowcount = myvalues(i - 1, columncount, 2)
                             Loop
                         End If
                         If mycell Is Nothing Then Exit Do
@@ -432,10 +431,8 @@ Public Class WebParmHtml
     End Function
     Private Function ConvertToColor(ByVal ss As String) As Color
         If ss = "" Then Return Color.FromArgb(0)
-        Dim c As Color
         Try
-            c = ColorTranslator.FromHtml(ss)
-            Return c
+            Return ColorTranslator.FromHtml(ss)
         Catch ex As Exception
             Return Color.FromArgb(0)
         End Try
