@@ -373,9 +373,7 @@ Public Class ChartGraph
     ''' the desktop overload.
     ''' </summary>
     Public Overloads Sub SetDataSource(ByVal gv As GridView)
-        Dim dgv As New DataGridView
-        dgv = ConvertGridViewToDGV(gv)
-        SetDataSource(dgv)
+        SetDataSource(ConvertGridViewToDGV(gv))
 
     End Sub
 	Public Overloads Sub SetDataSource(ByVal dgv As System.Windows.Forms.DataGridView)
@@ -585,8 +583,7 @@ Public Class ChartGraph
             chart.Legend.Position = Me.LegendPosition
             SetFont(myfont_legend, chart.Legend.Font)
             chart.Legend.Shadow = mylegendshadow
-            Dim lnestyle As Microsoft.Office.Interop.Excel.Border = chart.Legend.Border
-            lnestyle.LineStyle = mylegendlinestyle
+            chart.Legend.Border.LineStyle = mylegendlinestyle
         Catch ex As Exception
 
         End Try

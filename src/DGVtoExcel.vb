@@ -218,7 +218,7 @@ Public Module DGVtoExcel
                 ' Inserting the row moves everything below it down one row, so the ranges computed
                 ' earlier stay consistent. It goes to row 1 when there is no title and to row 2
                 ' under the title otherwise.
-                Dim rowdirection As Excel.XlInsertShiftDirection = -4121
+                Dim rowdirection As Excel.XlInsertShiftDirection = Excel.XlInsertShiftDirection.xlShiftDown
                 If title = "" Then
                     mySheets.Rows("1:1").Insert(Shift:=rowdirection)
                     mySheets.Cells(1, 1) = Tableheader
@@ -428,7 +428,7 @@ Public Module DGVtoExcel
             End If
             '判断表头是否为空
             If Tableheader <> "" Then
-                Dim rowdirection As Excel.XlInsertShiftDirection = -4121
+                Dim rowdirection As Excel.XlInsertShiftDirection = Excel.XlInsertShiftDirection.xlShiftDown
                 If title = "" Then
                     mySheets.Rows("1:1").Insert(Shift:=rowdirection)
                     mySheets.Cells(1, 1) = Tableheader

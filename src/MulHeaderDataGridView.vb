@@ -66,17 +66,17 @@ Public Class MulHeaderDataGridView
         hasshowerror = False
         iNodeLevels = 0
         ColLists.Clear()
-        Dim gg As Integer = 0
-        gg = myGetNodeLevels(_ColHeaderTreeView.Nodes)
+        Dim levels As Integer = 0
+        levels = myGetNodeLevels(_ColHeaderTreeView.Nodes)
 
 
-        If gg = 0 Then
+        If levels = 0 Then
             Exit Sub
         End If
         ' "/" is floating division and the Integer assignment rounds, so a 50 px header over 3
         ' levels gives 17 px bands. An empty tree returns early and keeps the previous band
         ' height.
-        iCellHeight = ColumnHeadersHeight / gg
+        iCellHeight = ColumnHeadersHeight / levels
     End Sub
 #End Region
 
@@ -180,12 +180,10 @@ Public Class MulHeaderDataGridView
             ' A leaf box runs from its own band to the bottom of the header. Example: 3 levels
             ' with 20 px bands and a leaf at Level 1 give a top offset of 20 and a height of
             ' 20*(3-1) = 40.
-            Dim recT As Rectangle = New Rectangle(e.CellBounds.Left, e.CellBounds.Top + node.Level * iCellHeight, width - HH, iCellHeight * (iNodeLevels - node.Level) - HH)
-            scRect = recT
+            scRect = New Rectangle(e.CellBounds.Left, e.CellBounds.Top + node.Level * iCellHeight, width - HH, iCellHeight * (iNodeLevels - node.Level) - HH)
         Else
             ' A parent box is exactly one band high, placed at the band of its Level.
-            Dim recT As Rectangle = New Rectangle(e.CellBounds.Left, e.CellBounds.Top + node.Level * iCellHeight, width - HH, iCellHeight - HH)
-            scRect = recT
+            scRect = New Rectangle(e.CellBounds.Left, e.CellBounds.Top + node.Level * iCellHeight, width - HH, iCellHeight - HH)
         End If
         e.Graphics.FillRectangle(backC, scRect)
         If node.Nodes.Count <= 0 Then
@@ -232,18 +230,18 @@ Public Class MulHeaderDataGridView
         Dim ind As Integer
         Dim firstNode As TreeNode
      
-        Dim mynext As TreeNode = tt.PrevNode
-        If mynext Is Nothing Then
+        Dim myprev As TreeNode = tt.PrevNode
+        If myprev Is Nothing Then
             firstNode = tt
         Else
-            Do While Not (mynext Is Nothing)
-                firstNode = mynext
-                mynext = mynext.PrevNode
+            Do While Not (myprev Is Nothing)
+                firstNode = myprev
+                myprev = myprev.PrevNode
             Loop
         End If
         If firstNode Is Nothing Then Return Nothing
         ' Sentinel above any DisplayIndex expected here.
-        Dim cc As Integer = 100000
+        Dim mindisplayindex As Integer = 100000
 
         If (firstNode.Nodes.Count > 0) Then
             Dim tempnode As TreeNode = Nothing
@@ -256,8 +254,8 @@ Public Class MulHeaderDataGridView
                 End If
                 ind = GetColumnListNodeIndex(tempnode)
                 If ind >= 0 Then
-                    If Me.Columns(ind).Visible AndAlso Me.Columns(ind).DisplayIndex < cc Then
-                        cc = Me.Columns(ind).DisplayIndex
+                    If Me.Columns(ind).Visible AndAlso Me.Columns(ind).DisplayIndex < mindisplayindex Then
+                        mindisplayindex = Me.Columns(ind).DisplayIndex
                         firstNodeCurrent = firstNode
                     End If
                 End If
@@ -266,7 +264,7 @@ Public Class MulHeaderDataGridView
             Return firstNodeCurrent
         End If
         tt = firstNode
-        cc = 100000
+        mindisplayindex = 100000
         Dim currentnode As TreeNode = Nothing
         Dim leafNode As TreeNode = Nothing
         Try
@@ -277,8 +275,8 @@ Public Class MulHeaderDataGridView
                     ind = GetColumnListNodeIndex(leafNode)
                 End If
                 If ind >= 0 Then
-                    If Me.Columns(ind).Visible AndAlso Me.Columns(ind).DisplayIndex < cc Then
-                        cc = Me.Columns(ind).DisplayIndex
+                    If Me.Columns(ind).Visible AndAlso Me.Columns(ind).DisplayIndex < mindisplayindex Then
+                        mindisplayindex = Me.Columns(ind).DisplayIndex
                         currentnode = tt
                     End If
                 End If
@@ -298,17 +296,17 @@ Public Class MulHeaderDataGridView
         If tt.Parent Is Nothing Then Return Nothing
         Dim ind As Integer
         Dim firstNode As TreeNode
-        Dim mynext As TreeNode = tt.PrevNode
-        If mynext Is Nothing Then
+        Dim myprev As TreeNode = tt.PrevNode
+        If myprev Is Nothing Then
             firstNode = tt
         Else
-            Do While Not (mynext Is Nothing)
-                firstNode = mynext
-                mynext = mynext.PrevNode
+            Do While Not (myprev Is Nothing)
+                firstNode = myprev
+                myprev = myprev.PrevNode
             Loop
         End If
         If firstNode Is Nothing Then Return Nothing
-        Dim cc As Integer = 100000
+        Dim mindisplayindex As Integer = 100000
 
         If (firstNode.Nodes.Count > 0) Then
             Dim tempnode As TreeNode = Nothing
@@ -321,8 +319,8 @@ Public Class MulHeaderDataGridView
                 End If
                 ind = GetColumnListNodeIndex(tempnode)
                 If ind >= 0 Then
-                    If Me.Columns(ind).Displayed AndAlso Me.Columns(ind).DisplayIndex < cc Then
-                        cc = Me.Columns(ind).DisplayIndex
+                    If Me.Columns(ind).Displayed AndAlso Me.Columns(ind).DisplayIndex < mindisplayindex Then
+                        mindisplayindex = Me.Columns(ind).DisplayIndex
                         firstNodeCurrent = firstNode
                     End If
                 End If
@@ -331,7 +329,7 @@ Public Class MulHeaderDataGridView
             Return firstNodeCurrent
         End If
         tt = firstNode
-        cc = 100000
+        mindisplayindex = 100000
         Dim currentnode As TreeNode = Nothing
         Dim leafNode As TreeNode = Nothing
         Try
@@ -342,8 +340,8 @@ Public Class MulHeaderDataGridView
                     ind = GetColumnListNodeIndex(leafNode)
                 End If
                 If ind >= 0 Then
-                    If Me.Columns(ind).Displayed AndAlso Me.Columns(ind).DisplayIndex < cc Then
-                        cc = Me.Columns(ind).DisplayIndex
+                    If Me.Columns(ind).Displayed AndAlso Me.Columns(ind).DisplayIndex < mindisplayindex Then
+                        mindisplayindex = Me.Columns(ind).DisplayIndex
                         currentnode = tt
                     End If
                 End If
@@ -484,17 +482,17 @@ Public Class MulHeaderDataGridView
         If tt.Parent Is Nothing Then Return tt
         Dim ind As Integer
         Dim firstNode As TreeNode
-        Dim mynext As TreeNode = tt.PrevNode
-        If mynext Is Nothing Then
+        Dim myprev As TreeNode = tt.PrevNode
+        If myprev Is Nothing Then
             firstNode = tt
         Else
-            Do While Not (mynext Is Nothing)
-                firstNode = mynext
-                mynext = mynext.PrevNode
+            Do While Not (myprev Is Nothing)
+                firstNode = myprev
+                myprev = myprev.PrevNode
             Loop
         End If
         If firstNode Is Nothing Then Return Nothing
-        Dim cc As Integer = 100000
+        Dim mindisplayindex As Integer = 100000
 
         If (firstNode.Nodes.Count > 0) Then
             Dim tempnode As TreeNode = Nothing
@@ -507,8 +505,8 @@ Public Class MulHeaderDataGridView
                 End If
                 ind = GetColumnListNodeIndex(tempnode)
                 If ind >= 0 Then
-                    If Me.Columns(ind).Displayed AndAlso Me.Columns(ind).DisplayIndex < cc Then
-                        cc = Me.Columns(ind).DisplayIndex
+                    If Me.Columns(ind).Displayed AndAlso Me.Columns(ind).DisplayIndex < mindisplayindex Then
+                        mindisplayindex = Me.Columns(ind).DisplayIndex
                         firstNodeCurrentinloop = tempnode
                     End If
                 End If
@@ -517,7 +515,7 @@ Public Class MulHeaderDataGridView
             Return firstNodeCurrentinloop
         End If
         tt = firstNode
-        cc = 100000
+        mindisplayindex = 100000
         Dim currentnode As TreeNode = Nothing
         Dim leafNode As TreeNode = Nothing
         Dim c As TreeNode = Nothing
@@ -531,8 +529,8 @@ Public Class MulHeaderDataGridView
                     c = leafNode
                 End If
                 If ind >= 0 Then
-                    If Me.Columns(ind).Displayed AndAlso Me.Columns(ind).DisplayIndex < cc Then
-                        cc = Me.Columns(ind).DisplayIndex
+                    If Me.Columns(ind).Displayed AndAlso Me.Columns(ind).DisplayIndex < mindisplayindex Then
+                        mindisplayindex = Me.Columns(ind).DisplayIndex
                         currentnode = c
                     End If
                 End If
@@ -553,17 +551,17 @@ Public Class MulHeaderDataGridView
         If tt.Parent Is Nothing Then Return tt
         Dim ind As Integer
         Dim firstNode As TreeNode
-        Dim mynext As TreeNode = tt.PrevNode
-        If mynext Is Nothing Then
+        Dim myprev As TreeNode = tt.PrevNode
+        If myprev Is Nothing Then
             firstNode = tt
         Else
-            Do While Not (mynext Is Nothing)
-                firstNode = mynext
-                mynext = mynext.PrevNode
+            Do While Not (myprev Is Nothing)
+                firstNode = myprev
+                myprev = myprev.PrevNode
             Loop
         End If
         If firstNode Is Nothing Then Return Nothing
-        Dim cc As Integer = 100000
+        Dim mindisplayindex As Integer = 100000
         If (firstNode.Nodes.Count > 0) Then
             Dim tempnode As TreeNode = Nothing
             Dim firstNodeCurrentinloop As TreeNode = Nothing
@@ -575,8 +573,8 @@ Public Class MulHeaderDataGridView
                 End If
                 ind = GetColumnListNodeIndex(tempnode)
                 If ind >= 0 Then
-                    If Me.Columns(ind).Visible AndAlso Me.Columns(ind).DisplayIndex < cc Then
-                        cc = Me.Columns(ind).DisplayIndex
+                    If Me.Columns(ind).Visible AndAlso Me.Columns(ind).DisplayIndex < mindisplayindex Then
+                        mindisplayindex = Me.Columns(ind).DisplayIndex
                         firstNodeCurrentinloop = tempnode
                     End If
                 End If
@@ -585,7 +583,7 @@ Public Class MulHeaderDataGridView
             Return firstNodeCurrentinloop
         End If
         tt = firstNode
-        cc = 100000
+        mindisplayindex = 100000
         Dim currentnode As TreeNode = Nothing
         Dim leafNode As TreeNode = Nothing
         Dim c As TreeNode = Nothing
@@ -599,8 +597,8 @@ Public Class MulHeaderDataGridView
                     c = leafNode
                 End If
                 If ind >= 0 Then
-                    If Me.Columns(ind).Visible AndAlso Me.Columns(ind).DisplayIndex < cc Then
-                        cc = Me.Columns(ind).DisplayIndex
+                    If Me.Columns(ind).Visible AndAlso Me.Columns(ind).DisplayIndex < mindisplayindex Then
+                        mindisplayindex = Me.Columns(ind).DisplayIndex
                         currentnode = c
                     End If
                 End If
